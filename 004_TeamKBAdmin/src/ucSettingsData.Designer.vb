@@ -1,0 +1,277 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class ucSettingsData
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ucSettingsData))
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.txtSharePointListSource = New System.Windows.Forms.TextBox
+        Me.cmdBrowse = New System.Windows.Forms.Button
+        Me.cmdTest = New System.Windows.Forms.Button
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.Label4 = New System.Windows.Forms.Label
+        Me.cmdExportURLToFile = New System.Windows.Forms.Button
+        Me.lblWarning = New System.Windows.Forms.Label
+        Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog
+        Me.cmdReset = New System.Windows.Forms.Button
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.Label6 = New System.Windows.Forms.Label
+        Me.Label7 = New System.Windows.Forms.Label
+        Me.Label8 = New System.Windows.Forms.Label
+        Me.LinkLabel1 = New System.Windows.Forms.LinkLabel
+        Me.Label9 = New System.Windows.Forms.Label
+        Me.PictureBox3 = New System.Windows.Forms.PictureBox
+        Me.PictureBox2 = New System.Windows.Forms.PictureBox
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
+        CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(3, 11)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(143, 13)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "KB Settings Data Source"
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(15, 49)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(391, 13)
+        Me.Label2.TabIndex = 1
+        Me.Label2.Text = "SharePoint list 'TeamKBSettings' where KB logic and settings data will be stored " & _
+            ":"
+        '
+        'txtSharePointListSource
+        '
+        Me.txtSharePointListSource.BackColor = System.Drawing.Color.AliceBlue
+        Me.txtSharePointListSource.Location = New System.Drawing.Point(15, 65)
+        Me.txtSharePointListSource.Name = "txtSharePointListSource"
+        Me.txtSharePointListSource.ReadOnly = True
+        Me.txtSharePointListSource.Size = New System.Drawing.Size(469, 21)
+        Me.txtSharePointListSource.TabIndex = 2
+        '
+        'cmdBrowse
+        '
+        Me.cmdBrowse.Location = New System.Drawing.Point(490, 63)
+        Me.cmdBrowse.Name = "cmdBrowse"
+        Me.cmdBrowse.Size = New System.Drawing.Size(87, 23)
+        Me.cmdBrowse.TabIndex = 3
+        Me.cmdBrowse.Text = "Browse..."
+        Me.cmdBrowse.UseVisualStyleBackColor = True
+        '
+        'cmdTest
+        '
+        Me.cmdTest.Location = New System.Drawing.Point(246, 91)
+        Me.cmdTest.Name = "cmdTest"
+        Me.cmdTest.Size = New System.Drawing.Size(116, 23)
+        Me.cmdTest.TabIndex = 4
+        Me.cmdTest.Text = "Test Connection"
+        Me.cmdTest.UseVisualStyleBackColor = True
+        '
+        'Label3
+        '
+        Me.Label3.Location = New System.Drawing.Point(25, 191)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(567, 81)
+        Me.Label3.TabIndex = 5
+        Me.Label3.Text = resources.GetString("Label3.Text")
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label4.Location = New System.Drawing.Point(25, 176)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(137, 13)
+        Me.Label4.TabIndex = 6
+        Me.Label4.Text = "Important Information"
+        '
+        'cmdExportURLToFile
+        '
+        Me.cmdExportURLToFile.Location = New System.Drawing.Point(368, 91)
+        Me.cmdExportURLToFile.Name = "cmdExportURLToFile"
+        Me.cmdExportURLToFile.Size = New System.Drawing.Size(116, 23)
+        Me.cmdExportURLToFile.TabIndex = 7
+        Me.cmdExportURLToFile.Text = "Export URL to file"
+        Me.cmdExportURLToFile.UseVisualStyleBackColor = True
+        '
+        'lblWarning
+        '
+        Me.lblWarning.ForeColor = System.Drawing.Color.Red
+        Me.lblWarning.Location = New System.Drawing.Point(25, 128)
+        Me.lblWarning.Name = "lblWarning"
+        Me.lblWarning.Size = New System.Drawing.Size(459, 38)
+        Me.lblWarning.TabIndex = 8
+        '
+        'cmdReset
+        '
+        Me.cmdReset.Location = New System.Drawing.Point(490, 92)
+        Me.cmdReset.Name = "cmdReset"
+        Me.cmdReset.Size = New System.Drawing.Size(87, 23)
+        Me.cmdReset.TabIndex = 9
+        Me.cmdReset.Text = "Reset"
+        Me.cmdReset.UseVisualStyleBackColor = True
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.Location = New System.Drawing.Point(25, 272)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(252, 13)
+        Me.Label5.TabIndex = 11
+        Me.Label5.Text = "Office 365 SharePoint Online Requirements:"
+        '
+        'Label6
+        '
+        Me.Label6.Location = New System.Drawing.Point(25, 288)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(583, 18)
+        Me.Label6.TabIndex = 10
+        Me.Label6.Text = "If you are trying to use Office365 SharePoint Online, make sure" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
+        '
+        'Label7
+        '
+        Me.Label7.Location = New System.Drawing.Point(51, 306)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(526, 31)
+        Me.Label7.TabIndex = 12
+        Me.Label7.Text = "You have Windows Vista SP2 or Windows 7 or Windows 2008. Windows XP is not suppor" & _
+            "ted for connecting to Office 365 SharePoint."
+        '
+        'Label8
+        '
+        Me.Label8.Location = New System.Drawing.Point(51, 356)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(526, 31)
+        Me.Label8.TabIndex = 13
+        Me.Label8.Text = "Windows Identity Foundation (WIF) component is installed on your system. You can " & _
+            "download and install this component from the Requirements page:"
+        '
+        'LinkLabel1
+        '
+        Me.LinkLabel1.AutoSize = True
+        Me.LinkLabel1.Location = New System.Drawing.Point(51, 387)
+        Me.LinkLabel1.Name = "LinkLabel1"
+        Me.LinkLabel1.Size = New System.Drawing.Size(297, 13)
+        Me.LinkLabel1.TabIndex = 14
+        Me.LinkLabel1.TabStop = True
+        Me.LinkLabel1.Text = "http://www.kbvendor.example/TeamKnowledgeBaseSP/Requirements.asp"
+        '
+        'Label9
+        '
+        Me.Label9.Location = New System.Drawing.Point(51, 337)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(526, 16)
+        Me.Label9.TabIndex = 17
+        Me.Label9.Text = "Microsoft .NET Framework 3.5 or above is installed"
+        '
+        'PictureBox3
+        '
+        Me.PictureBox3.Image = My.Resources.Resources.bullet_green
+        Me.PictureBox3.Location = New System.Drawing.Point(31, 337)
+        Me.PictureBox3.Name = "PictureBox3"
+        Me.PictureBox3.Size = New System.Drawing.Size(14, 13)
+        Me.PictureBox3.TabIndex = 18
+        Me.PictureBox3.TabStop = False
+        '
+        'PictureBox2
+        '
+        Me.PictureBox2.Image = My.Resources.Resources.bullet_green
+        Me.PictureBox2.Location = New System.Drawing.Point(31, 357)
+        Me.PictureBox2.Name = "PictureBox2"
+        Me.PictureBox2.Size = New System.Drawing.Size(14, 13)
+        Me.PictureBox2.TabIndex = 16
+        Me.PictureBox2.TabStop = False
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.Image = My.Resources.Resources.bullet_green
+        Me.PictureBox1.Location = New System.Drawing.Point(31, 309)
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.Size = New System.Drawing.Size(14, 13)
+        Me.PictureBox1.TabIndex = 15
+        Me.PictureBox1.TabStop = False
+        '
+        'ucSettingsData
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.PictureBox3)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.PictureBox2)
+        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.LinkLabel1)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.cmdReset)
+        Me.Controls.Add(Me.lblWarning)
+        Me.Controls.Add(Me.cmdExportURLToFile)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.cmdTest)
+        Me.Controls.Add(Me.cmdBrowse)
+        Me.Controls.Add(Me.txtSharePointListSource)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label1)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Name = "ucSettingsData"
+        Me.Size = New System.Drawing.Size(626, 428)
+        CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtSharePointListSource As System.Windows.Forms.TextBox
+    Friend WithEvents cmdBrowse As System.Windows.Forms.Button
+    Friend WithEvents cmdTest As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cmdExportURLToFile As System.Windows.Forms.Button
+    Friend WithEvents lblWarning As System.Windows.Forms.Label
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents cmdReset As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents LinkLabel1 As System.Windows.Forms.LinkLabel
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+
+End Class
