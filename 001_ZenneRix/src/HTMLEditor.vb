@@ -67,11 +67,15 @@ Err:
         Err.Clear()
     End Sub
 
+    Private szKeptHTML As String = ""
     Public Property HTML() As String
         Get
+            If ieeEditor.Document Is Nothing Then Return szKeptHTML
             Return ieeEditor.DocumentText
         End Get
         Set(ByVal p_szHTML As String)
+            szKeptHTML = p_szHTML
+            If ieeEditor.Document Is Nothing Then Exit Property
             ' OpenNew replaces the current page, and Write loads the new markup into it.
             Me.ieeEditor.Document.OpenNew(False)
             Me.ieeEditor.Document.Write(p_szHTML)
