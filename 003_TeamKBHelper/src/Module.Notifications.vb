@@ -5,7 +5,7 @@ Imports ZenneRix
 Imports System.IO
 Imports System.Web.Mail
 
-Module mNotifications
+Public Module mNotifications
     '
     'Declarations
     '

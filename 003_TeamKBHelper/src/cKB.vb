@@ -444,7 +444,7 @@ Error_Handler:
 
 		' Parts are tab-separated with no zero padding. For example, month 3 and minute 7 appear
 		' as "3" and "7".
-		DateToString = Year(dt) & Chr(9) & Month(dt) & Chr(9) & Day(dt) & Chr(9) & Hour(dt) & Chr(9) & Minute(dt)
+		DateToString = Year(dt) & Chr(9) & Month(dt) & Chr(9) & DateAndTime.Day(dt) & Chr(9) & Hour(dt) & Chr(9) & Minute(dt)
 
 		Exit Function
 

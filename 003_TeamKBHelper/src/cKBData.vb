@@ -62,7 +62,7 @@ L0:
     ''' Rewrites each "cid:" image link to a path in the list's attachment folder. Without an ID the
     ''' folder is "**X**", which ToSharePoint replaces once the new item's ID is known.
     ''' </summary>
-    Private Function GetCaseBodyOptimizedForSharePoint(ByVal objSafeItem As Object, Optional ByVal strID As String = "") As String
+    Friend Function GetCaseBodyOptimizedForSharePoint(ByVal objSafeItem As Object, Optional ByVal strID As String = "") As String
         On Error GoTo L0
         Dim strCaseBody As String
 

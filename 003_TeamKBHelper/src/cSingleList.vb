@@ -42,7 +42,7 @@ L0:
         End If
 
         For Each objPath In dicList.Values
-            arrUserFolders(intCnt) = Trim(objPath)
+            arrUserFolders(intCnt) = EncodeValue(Trim(objPath))
             intCnt = intCnt + 1
         Next
         strUserPathsTXT = Join(arrUserFolders, ":")
@@ -55,7 +55,7 @@ L0:
 
     Public Function ToArray()
         On Error GoTo L0
-        Dim arrList, strRec As String, intCnt As Integer
+        Dim arrList(,) As Object, strRec As String, intCnt As Integer
         ' A single column with rows 0 to Count-1. Empty values are skipped and leave unset rows at
         ' the end.
         ReDim arrList(dicList.Count - 1, 0)

@@ -58,7 +58,7 @@ Public Class cSharePointFields
     Public Function ToArray()
         On Error GoTo L0
         Dim intRecCnt As Integer
-        Dim arrFields, objField As cSharePointField
+        Dim arrFields(,) As Object, objField As cSharePointField
 
         ' Rows hold Caption, FieldType and Name in columns 0 to 2, the layout FromArray reads
         ' back. A Nothing entry is skipped without using a row, so its row stays empty at the end.
