@@ -1,0 +1,100 @@
+''' <summary>The Helper's shared parts and team settings, through its own code against the SharePoint stand-in.</summary>
+Public Class HelperTests
+
+    ' The settings site as the data source screen stores it, and a fresh team settings object.
+    Private Shared Sub UseSettingsSite(ByVal url As String)
+        DeleteRootKey()
+        WriteSettingToRegistry(, "SharePointSettingsSiteURL", url)
+        objMySettings = New cMySettings
+        objMySettings.ReadSettings()
+        objTeamSettings = New cTeamSettings
+    End Sub
+
+    ' The days-left line of the licence dialog, shown as the program shows it when the trial gate refuses.
+    Private Shared Function TrialDaysLine(ByVal d As Dialogs) As String()
+        Dim line As String() = {""}
+        d.On("fLicense", Sub(f)
+                             line(0) = CType(Dialogs.Item(f, "lblTrialDays"), Label).Text
+                             f.Close()
+                         End Sub)
+        Return line
+    End Function
+
+    <Fact>
+    Public Sub TeamSettingsSurviveSaveReadBackAndSyncIntoTheRegistry()
+        Using s As New Sandbox()
+            UseSettingsSite(s.SiteUrl)
+            Assert.True(objTeamSettings.SetupSettingsDataList())
+            Dim kb As New cConfiguredList With {.ListSiteURL = s.SiteUrl, .ListName = "KB", .ListGUID = "{6A1F3C2E-0B7D-4E59-9C41-2D8E5F7A9B10}", .Mappings = New cMappings}
+            kb.Mappings.FromString("Subject;Title:HTMLBody;KB_x0020_Body:Problem Category;Problem_x0020_Category")
+            Dim lists As New cConfiguredLists
+            lists.DicList.Add(GetKeyName(s.SiteUrl, "KB"), kb)
+            objTeamSettings.SaveConfiguredList("strTPS1", lists.ToStringValues())
+            objTeamSettings.dicProblemCategories.FromArray({"Printer", "Network"})
+            objTeamSettings.dicProblemTypes.FromArray(New Object(,) {{"Paper jam", "Printer"}, {"No signal", "Network"}, {"Toner|low;#SEP#", "Printer"}})
+            objTeamSettings.SaveOtherSettingsToSharePointItem()
+
+            ' Read back by a new object: the encrypted trial mark in the general settings must still decrypt
+            ' to a running evaluation, or the gate would refuse.
+            Dim t As New cTeamSettings
+            Assert.True(t.ReadSettingsData())
+            Dim back As cConfiguredList = t.GetCommonConfigureListFromKey(GetKeyName(s.SiteUrl.ToUpper() & "/", "kb"))
+            Assert.Equal("KB_x0020_Body", back.Mappings.GetSharePointField("HTMLBody"))
+            Assert.Equal({"Network", "Printer"}, t.ProblemCategoriesList.OrderBy(Function(x) x))
+            Assert.Equal({"No signal", "Paper jam", "Toner|low;#SEP#"}, t.ProblemTypesList.OrderBy(Function(x) x))
+
+            SyncTeamSettingsFromSharePointList()
+            Dim local As New cGlobalSettings
+            local.ReadGeneralSettings()
+            Assert.Equal("Problem_x0020_Category", local.GetCommonConfigureListFromKey(GetKeyName(s.SiteUrl, "KB")).Mappings.GetSharePointField("Problem Category"))
+            Assert.Equal({"Paper jam", "Toner|low;#SEP#"}, local.problemCategoryTypes("Printer").dicList.Values.OrderBy(Function(x) x))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrialRunsThirtyDaysFromTheSettingsListsCreation()
+        Dim d As New Dialogs()
+        d.Start()
+        Try
+            Using s As New Sandbox()
+                UseSettingsSite(s.SiteUrl)
+                Assert.True(objTeamSettings.SetupSettingsDataList())
+                Assert.True(New cTeamSettings().ReadSettingsData())
+                Dim line As String() = TrialDaysLine(d)
+                Using f As New fLicense()
+                    f.ShowDialog()
+                End Using
+                Assert.Equal("You have 30 days left to evaluate the product.", line(0))
+            End Using
+
+            ' A settings list created 31 days ago: the trial mark is dated from it and the gate refuses.
+            Using s As New Sandbox()
+                Dim created As String = Date.UtcNow.AddDays(-31).ToString("yyyyMMdd HH:mm:ss")
+                Dim dir As String = Path.Combine(s.SharePoint.DataFolder, "sites", "kb", "Lists", "TeamKBSettings")
+                Directory.CreateDirectory(dir)
+                File.WriteAllText(Path.Combine(dir, "list.xml"), "<List ID=""{" & Guid.NewGuid().ToString() & "}"" Title=""TeamKBSettings"" Description="""" ServerTemplate=""100"" Created=""" & created & """ Modified=""" & created & """ NextID=""1""><Fields><Field Name=""Title"" StaticName=""Title"" DisplayName=""Title"" Type=""Text"" /></Fields><Items /></List>")
+                UseSettingsSite(s.SiteUrl)
+                objTeamSettings.SetupSettingsDataList()
+                Dim line As String() = TrialDaysLine(d)
+                Assert.False(New cTeamSettings().ReadSettingsData())
+                Assert.Equal("You have 0 days left to evaluate the product.", line(0))
+            End Using
+        Finally
+            d.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RegistrySettingsAreKeptPerSectionAndRemovedWithTheRootKey()
+        DeleteRootKey()
+        WriteSettingToRegistry("SelectKBUI", "Width", "640")
+        WriteSettingToRegistry("SPListDialogUI", "Width", "530")
+        WriteSettingToRegistry(, "Width", "1")
+        Assert.Equal("640", ReadSettingFromRegistry("SelectKBUI", "Width", ""))
+        Assert.Equal("530", ReadSettingFromRegistry("SPListDialogUI", "Width", ""))
+        Assert.Equal("1", ReadSettingFromRegistry(, "Width", ""))
+        DeleteRootKey()
+        Assert.Equal("none", ReadSettingFromRegistry("SelectKBUI", "Width", "none"))
+    End Sub
+
+End Class
