@@ -323,7 +323,7 @@ L1:
                     ' kept when it returns Nothing.
                     Dim objNewReplyEmail As Object = Nothing 'Outlook.MailItem
 77:                 objNewReplyEmail = objSelectedKB.ReplyKBToEmail(objReplyEmail, strSelectedKB, intSelectedFormatEmbed, objEmail)
-                    If objNewReplyEmail IsNot Nothing Then
+                    If objNewReplyEmail IsNot Nothing AndAlso Not TypeOf objNewReplyEmail Is String Then
                         objReplyEmail = objNewReplyEmail
                     End If
 78:             ElseIf intSelectedFormatEmbed = 5 Then

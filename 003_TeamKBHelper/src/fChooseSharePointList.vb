@@ -62,6 +62,8 @@ L0:
         On Error GoTo L0
 
         Dim xnList As XmlNode
+        ' GetListInfo keeps the lists service of the site connected before; the typed site may differ.
+        If Not objSharePointList.ConnectLists(False) Then Exit Function
         xnList = objSharePointList.GetListInfo("", strListName, False)
         IsDirectSharePointListPath = False
         If xnList IsNot Nothing Then

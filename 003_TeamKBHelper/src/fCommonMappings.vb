@@ -709,6 +709,8 @@ ErrHandler:
             fChooseList.blnLoadSavedListSettings = False
         End If
         fChooseList.ShowDialog()
+        ' Under Mono a modal dialog that hides itself leaves the form under it disabled.
+        Me.Enabled = True
         Me.TopMost = True
 
         On Error Resume Next
@@ -730,7 +732,8 @@ ErrHandler:
                     showProgressDialog()
 
                     'Load the existing mappings of the selected list
-                    ConfigureListSetting.Mappings = New cMappings
+                    ' A new entry, so the one of the list shown before (stored under its own key) is kept.
+                    ConfigureListSetting = New cConfiguredList With {.Mappings = New cMappings}
                     strSelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)
 
                     If CommonConfiguredLists.DicList.ContainsKey(strSelectedKey) Then

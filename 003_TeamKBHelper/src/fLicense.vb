@@ -35,9 +35,9 @@ L0:
 
     Private Sub subIdleProgressBar(ByVal blnProcess As Boolean)
         Me.pb.Visible = blnProcess
-        Me.txtCode.Enabled = blnProcess
-        Me.txtRegisteredEmail.Enabled = blnProcess
-        Me.cmdBuyNow.Enabled = blnProcess
+        Me.txtCode.Enabled = Not blnProcess
+        Me.txtRegisteredEmail.Enabled = Not blnProcess
+        Me.cmdBuyNow.Enabled = Not blnProcess
     End Sub
 
     Private Sub cmdActivate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdActivate.Click

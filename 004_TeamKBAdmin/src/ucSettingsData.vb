@@ -60,6 +60,8 @@ Public Class ucSettingsData
 
         Err.Clear()
 
+        ' Under Mono a modal dialog that hides itself leaves the form under it disabled.
+        Me.ParentForm.Enabled = True
         Me.ParentForm.TopMost = True
 
         Exit Sub
@@ -114,6 +116,8 @@ HandleError:
             Else
 
                 lblWarning.Text = "There is a problem in creating/accessing the Settings Data from the Team KnowledgeBase list under '" & SettingsURL & "'"
+                ' Back to the stored site, so Save again retries instead of finding the site unchanged.
+                objMySettings.ReadSettings()
 
                 SaveGlobalSettings = False
             End If
