@@ -17,8 +17,6 @@ Public Class frmManagerSettings
         ClientSize = New Size(740, 530)
         StartPosition = FormStartPosition.CenterScreen
         TopMost = True
-        ' Under Mono a dialog that ends its modal run with Hide (as the Browse chooser does) leaves this form disabled.
-        AddHandler objControl.cmdBrowse.Click, Sub() Enabled = True
     End Sub
 
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSave.Click

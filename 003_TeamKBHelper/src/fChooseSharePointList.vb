@@ -620,4 +620,9 @@ L0:
     Private Sub tvSites_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvSites.AfterSelect
 
     End Sub
+
+    ' The chooser ends its modal run with Hide.
+    Private Sub fChooseSharePointList_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        EnableFormsUnder(Me)
+    End Sub
 End Class

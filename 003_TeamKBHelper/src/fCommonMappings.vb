@@ -709,8 +709,6 @@ ErrHandler:
             fChooseList.blnLoadSavedListSettings = False
         End If
         fChooseList.ShowDialog()
-        ' Under Mono a modal dialog that hides itself leaves the form under it disabled.
-        Me.Enabled = True
         Me.TopMost = True
 
         On Error Resume Next

@@ -32,11 +32,7 @@ Public Class frmErrorReport
 
     End Sub
 
-    ' Under Mono a modal dialog that hides itself leaves the forms under it disabled.
     Private Sub frmErrorReport_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        If Me.Visible Then Exit Sub
-        For Each f As Form In Application.OpenForms
-            If f IsNot Me Then f.Enabled = True
-        Next
+        EnableFormsUnder(Me)
     End Sub
 End Class

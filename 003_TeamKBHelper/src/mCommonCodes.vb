@@ -207,6 +207,17 @@ Public Module mCommonCodes
         Err.Clear()
     End Sub
 
+    ''' <summary>
+    ''' Under Mono a modal dialog that ends its run with Hide leaves the forms under it disabled: a dialog
+    ''' that hides itself calls this from VisibleChanged to enable them again.
+    ''' </summary>
+    Public Sub EnableFormsUnder(ByVal dlg As Form)
+        If dlg.Visible Then Exit Sub
+        For Each f As Form In Application.OpenForms
+            If f IsNot dlg Then f.Enabled = True
+        Next
+    End Sub
+
     Public Sub subEnd()
         On Error Resume Next
         EndProgressDialog()

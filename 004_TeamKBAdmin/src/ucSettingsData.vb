@@ -60,8 +60,6 @@ Public Class ucSettingsData
 
         Err.Clear()
 
-        ' Under Mono a modal dialog that hides itself leaves the form under it disabled.
-        Me.ParentForm.Enabled = True
         Me.ParentForm.TopMost = True
 
         Exit Sub
