@@ -429,10 +429,7 @@ Public Class AdminTests
     <Fact>
     Public Sub LapsedTrialStopsEveryCommandButTheDataSourceScreen()
         Using s As New Sandbox()
-            Dim created As String = Date.UtcNow.AddDays(-31).ToString("yyyyMMdd HH:mm:ss")
-            Dim dir As String = Path.Combine(s.SharePoint.DataFolder, "sites", "kb", "Lists", "TeamKBSettings")
-            Directory.CreateDirectory(dir)
-            File.WriteAllText(Path.Combine(dir, "list.xml"), "<List ID=""{" & Guid.NewGuid().ToString() & "}"" Title=""TeamKBSettings"" ServerTemplate=""100"" Created=""" & created & """ Modified=""" & created & """ NextID=""1""><Fields><Field Name=""Title"" StaticName=""Title"" DisplayName=""Title"" Type=""Text"" /></Fields><Items /></List>")
+            Sandbox.WriteSettingsList(s.SharePoint.DataFolder, 31)
             For Each command As String In {"4", "Register", "MappingMode|x|S|E"}
                 Dim out As String = Run(s, command, "Lapsed")
                 Assert.Equal(1, out.Split({"FORM "}, StringSplitOptions.None).Count(Function(x) x.StartsWith("fLicense")))

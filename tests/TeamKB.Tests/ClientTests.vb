@@ -96,10 +96,7 @@ Public Class ClientTests
 
     ' A settings list created 31 days ago: the trial mark dates from then and the gate refuses.
     Public Shared Sub Expired(ByVal d As Dialogs)
-        Dim created As String = Date.UtcNow.AddDays(-31).ToString("yyyyMMdd HH:mm:ss")
-        Dim dir As String = Path.Combine(Home, "sharepoint", "sites", "kb", "Lists", "TeamKBSettings")
-        Directory.CreateDirectory(dir)
-        File.WriteAllText(Path.Combine(dir, "list.xml"), "<List ID=""{" & Guid.NewGuid().ToString() & "}"" Title=""TeamKBSettings"" Description="""" ServerTemplate=""100"" Created=""" & created & """ Modified=""" & created & """ NextID=""1""><Fields><Field Name=""Title"" StaticName=""Title"" DisplayName=""Title"" Type=""Text"" /></Fields><Items /></List>")
+        Sandbox.WriteSettingsList(Path.Combine(Home, "sharepoint"), 31)
         Seed("stale")
     End Sub
 

@@ -69,10 +69,7 @@ Public Class HelperTests
 
             ' A settings list created 31 days ago: the trial mark is dated from it and the gate refuses.
             Using s As New Sandbox()
-                Dim created As String = Date.UtcNow.AddDays(-31).ToString("yyyyMMdd HH:mm:ss")
-                Dim dir As String = Path.Combine(s.SharePoint.DataFolder, "sites", "kb", "Lists", "TeamKBSettings")
-                Directory.CreateDirectory(dir)
-                File.WriteAllText(Path.Combine(dir, "list.xml"), "<List ID=""{" & Guid.NewGuid().ToString() & "}"" Title=""TeamKBSettings"" Description="""" ServerTemplate=""100"" Created=""" & created & """ Modified=""" & created & """ NextID=""1""><Fields><Field Name=""Title"" StaticName=""Title"" DisplayName=""Title"" Type=""Text"" /></Fields><Items /></List>")
+                Sandbox.WriteSettingsList(s.SharePoint.DataFolder, 31)
                 UseSettingsSite(s.SiteUrl)
                 objTeamSettings.SetupSettingsDataList()
                 Dim line As String() = TrialDaysLine(d)

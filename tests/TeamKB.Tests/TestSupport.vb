@@ -71,6 +71,17 @@ Public Class Sandbox
         Return doc
     End Function
 
+    ''' <summary>
+    ''' An empty TeamKBSettings list in the sample site of a stand-in's data folder, created that many days ago: the
+    ''' trial runs from its creation.
+    ''' </summary>
+    Public Shared Sub WriteSettingsList(ByVal dataFolder As String, ByVal daysAgo As Integer)
+        Dim created As String = Date.UtcNow.AddDays(-daysAgo).ToString("yyyyMMdd HH:mm:ss")
+        Dim dir As String = Path.Combine(dataFolder, "sites", "kb", "Lists", "TeamKBSettings")
+        Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(Path.Combine(dir, "list.xml"), "<List ID=""{" & Guid.NewGuid().ToString() & "}"" Title=""TeamKBSettings"" Description="""" ServerTemplate=""100"" Created=""" & created & """ Modified=""" & created & """ NextID=""1""><Fields><Field Name=""Title"" StaticName=""Title"" DisplayName=""Title"" Type=""Text"" /></Fields><Items /></List>")
+    End Sub
+
     Public Shared Function RepoRoot() As String
         Dim dir As String = Path.GetDirectoryName(GetType(Sandbox).Assembly.Location)
         While Not IO.File.Exists(Path.Combine(dir, "TeamKB.slnx"))
