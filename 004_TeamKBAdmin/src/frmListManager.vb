@@ -24,10 +24,7 @@ Public Class frmListManager
     End Sub
 
     Private Sub ShowCategories()
-        lstCategories.Items.Clear()
-        For Each strCategory As String In objCategories.dicList.Values
-            lstCategories.Items.Add(strCategory)
-        Next
+        subAddToComboOrList(lstCategories, objCategories.dicList, True)
         If lstCategories.Items.Count > 0 Then lstCategories.SelectedIndex = 0 Else ShowTypes()
     End Sub
 
