@@ -207,6 +207,7 @@ ErrorHandler:
 
         If dicList.Count > 0 Then
             nodeList = Me.tvKB.Nodes.Add(strList, strList, "list")
+            nodeList.Tag = "list"
             For Each strCategory In objTeamSettings.dicProblemCategories.dicList.Values
                 If objTeamSettings.problemCategoryTypes.ContainsKey(strCategory) Then
                     nodeCategory = nodeList.Nodes.Add(strCategory, strCategory, "category")
@@ -519,9 +520,12 @@ ErrorHandler:
         Dim strSelectedName As String = ""
         Dim strValueText As String
 
-        ' Category and type nodes carry their kind in Tag. Article nodes carry their dicList key,
+        ' List, category and type nodes carry their kind in Tag. Article nodes carry their dicList key,
         ' which is used for the lookup below.
-        If e.Tag = "category" Then
+        If e.Tag = "list" Then
+            SelectedID = ""
+            e.SelectedImageKey = "list"
+        ElseIf e.Tag = "category" Then
             SelectedID = ""
             e.SelectedImageKey = "category"
         ElseIf e.Tag = "type" Then

@@ -173,6 +173,7 @@ Public Class ClientTests
         g.SaveTemplatesToRegistry()
         d.On("frmSelectKB", Sub(f)
                                 Show(f)
+                                ClickNode(Dialogs.Item(f, "tvKB"), CType(Dialogs.Item(f, "tvKB"), TreeView).Nodes(0).Text)
                                 ClickNode(Dialogs.Item(f, "tvKB"), p(0))
                                 CType(Dialogs.Item(f, p(1)), RadioButton).Checked = True
                                 If p(2) <> "" Then CType(Dialogs.Item(f, p(2)), RadioButton).Checked = True
