@@ -306,9 +306,23 @@ Namespace Microsoft.Office.Interop.Outlook
     ' One item file: "Key: value" header lines, a blank line, the plain body, then optionally a line "--- HTML ---"
     ' followed by the HTML body. Attachment files sit in the folder "<item name>.files" beside it.
     Public Class MailItem
-        Friend Fld As MAPIFolder, FileName As String, P As String = "", H As String = ""
+        Friend Fld As MAPIFolder, FileName As String, P As String = "", H As String = "", Rcpt As String = ""
         Public Property Subject As String = ""
-        Public Property [To] As String = ""
+        ' As Outlook gives it: the recipients' display names (the address where there is none), "; "-separated. The
+        ' item keeps the full "Name <address>" list it was given.
+        Public Property [To] As String
+            Get
+                Dim names As New List(Of String)
+                For Each r In Rcpt.Split(";"c)
+                    Dim m = Regex.Match(r.Trim, "^""?(.*?)""?\s*<([^>]*)>$")
+                    If r.Trim <> "" Then names.Add(If(Not m.Success, r.Trim, If(m.Groups(1).Value <> "", m.Groups(1).Value, m.Groups(2).Value)))
+                Next
+                Return String.Join("; ", names)
+            End Get
+            Set(v As String)
+                Rcpt = v
+            End Set
+        End Property
         Public Property SenderName As String = ""
         Public Property SenderEmailAddress As String = ""
         Public Property MessageClass As String = "IPM.Note"
@@ -434,7 +448,7 @@ Namespace Microsoft.Office.Interop.Outlook
                 n += 1 : FileName = Format(Now, "yyyyMMdd-HHmmss") & "-" & n & ".txt"
             Loop
             Dim d = Path.ChangeExtension(Loc(), ".files"), s As New Text.StringBuilder
-            s.Append(Ln("Subject", Subject) & Ln("From", From()) & Ln("To", [To]) & Ln("Format", Mid(BodyFormat.ToString, 9)) & Ln("Class", MessageClass))
+            s.Append(Ln("Subject", Subject) & Ln("From", From()) & Ln("To", Rcpt) & Ln("Format", Mid(BodyFormat.ToString, 9)) & Ln("Class", MessageClass))
             For Each a In Attachments.L
                 Dim t = Path.Combine(d, a.FileName)
                 Directory.CreateDirectory(d)

@@ -391,7 +391,7 @@ Public Class ClientTests
 
             Dim link As String = RunReply(s, "[1] Printer jams|optURL||1|1", "Sent Items")
             Dim url As String = s.SiteUrl & "/Lists/KB/DispForm.aspx?id=1"
-            Assert.Contains("U[1|Jane Doe <jane@example.com>||Printer jams|RE: Printer jams|Hardware|Printer|", link)
+            Assert.Contains("U[1|Jane Doe||Printer jams|RE: Printer jams|Hardware|Printer|", link)
             Assert.Contains("|<br><br><a href='" & url & "'><b>KB #1 - Printer jams</b></a>]<br><br>", link)
             Assert.Equal(1, MailCount(s, "Drafts"))
         End Using
