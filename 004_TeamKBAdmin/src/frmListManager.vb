@@ -44,7 +44,7 @@ Public Class frmListManager
 
     Private Sub cmdAddCategory_Click() Handles cmdAddCategory.Click
         Dim strCategory As String = Trim(txtCategory.Text)
-        If strCategory = "" OrElse objCategories.dicList.ContainsKey(strCategory) Then Exit Sub
+        If strCategory = "" OrElse New List(Of String)(objCategories.dicList.Keys).Exists(Function(k) LCase(k) = LCase(strCategory)) Then Exit Sub
         objCategories.dicList.Add(strCategory, strCategory)
         txtCategory.Text = ""
         ShowCategories()

@@ -256,6 +256,8 @@ Public Class AdminTests
         Seed("Printer", "Paper jam;Printer")
         d.On("frmListManager", Sub(f)
                                    Log("TYPES", String.Join(",", CType(Dialogs.Item(f, "lstTypes"), ListBox).Items.Cast(Of String)()))
+                                   SetTxt(f, "txtCategory", "printer")
+                                   Dialogs.Click(f, "cmdAddCategory")
                                    SetTxt(f, "txtCategory", "Network")
                                    Dialogs.Click(f, "cmdAddCategory")
                                    SetTxt(f, "txtType", "No signal")
