@@ -314,8 +314,8 @@ Namespace Microsoft.Office.Interop.Outlook
             Get
                 Dim names As New List(Of String)
                 For Each r In Rcpt.Split(";"c)
-                    Dim m = Regex.Match(r.Trim, "^""?(.*?)""?\s*<([^>]*)>$")
-                    If r.Trim <> "" Then names.Add(If(Not m.Success, r.Trim, If(m.Groups(1).Value <> "", m.Groups(1).Value, m.Groups(2).Value)))
+                    Dim na = NameAndAddress(r)
+                    If r.Trim <> "" Then names.Add(If(na(0) <> "", na(0).Trim(""""c), na(1)))
                 Next
                 Return String.Join("; ", names)
             End Get
@@ -347,6 +347,12 @@ Namespace Microsoft.Office.Interop.Outlook
             If SenderName = "" OrElse SenderName = SenderEmailAddress Then Return SenderEmailAddress
             Return SenderName & If(SenderEmailAddress = "", "", " <" & SenderEmailAddress & ">")
         End Function
+        ' "Name <address>" as {name, address}; a bare value is the name, and the address too when it holds an @.
+        Friend Shared Function NameAndAddress(v As String) As String()
+            Dim m = Regex.Match(v.Trim, "^(.*?)\s*<([^>]*)>$")
+            If m.Success Then Return {m.Groups(1).Value, m.Groups(2).Value}
+            Return {v.Trim, If(v.Contains("@"), v.Trim, "")}
+        End Function
         Friend Function Prop(n As String) As String
             Dim u = UserProperties.Find(n)
             Return If(u Is Nothing, "", CStr(u.Value))
@@ -362,9 +368,8 @@ Namespace Microsoft.Office.Interop.Outlook
                     Case "format" : fmt = v
                     Case "class" : MessageClass = v
                     Case "from"
-                        Dim m = Regex.Match(v, "^(.*?)\s*<([^>]*)>$")
-                        SenderName = If(m.Success, m.Groups(1).Value, v)
-                        SenderEmailAddress = If(m.Success, m.Groups(2).Value, If(v.Contains("@"), v, ""))
+                        Dim na = NameAndAddress(v)
+                        SenderName = na(0) : SenderEmailAddress = na(1)
                     Case "attachment"
                         Dim p = v.Split(";"c), a As New Attachment(Path.Combine(Path.ChangeExtension(f, ".files"), p(0).Trim))
                         For j = 1 To p.Length - 1
