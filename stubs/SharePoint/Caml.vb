@@ -63,7 +63,8 @@ Namespace SharePointStandIn
             Return String.Compare(a, b, StringComparison.OrdinalIgnoreCase)
         End Function
 
-        Private Function Bool(s As String) As Integer
+        ' 1 for a true value as SharePoint writes or accepts it, else 0.
+        Public Function Bool(s As String) As Integer
             Return If({"1", "true", "yes", "-1"}.Contains(LCase(Trim(s))), 1, 0)
         End Function
     End Module

@@ -232,16 +232,6 @@ Namespace SharePointStandIn
             Return If(f Is Nothing, Nothing, f.GetAttribute("Name"))
         End Function
 
-        Public Function FieldType(name As String) As String
-            Select Case Canonical(name)
-                Case "ID" : Return "Counter"
-                Case "Created", "Modified" : Return "DateTime"
-                Case Nothing : Return ""
-            End Select
-            Dim f = Field(name)
-            Return If(f Is Nothing, "", f.GetAttribute("Type"))
-        End Function
-
         Public Function AllNames() As List(Of String)
             Dim r As New List(Of String) From {"ID"}
             r.AddRange(Fields().Select(Function(f) f.GetAttribute("Name")))
@@ -288,7 +278,7 @@ Namespace SharePointStandIn
                 Case "DateTime"
                     If DateTime.TryParse(value, Inv, DateTimeStyles.None, d) Then value = d.ToString("yyyy-MM-dd HH:mm:ss", Inv)
                 Case "Boolean"
-                    If value <> "" Then value = If({"1", "true", "yes", "-1"}.Contains(LCase(Trim(value))), "1", "0")
+                    If value <> "" Then value = CStr(Caml.Bool(value))
             End Select
             For Each old In Elems(item, "Value").Where(Function(e) Same(e.GetAttribute("Name"), name)).ToList()
                 item.RemoveChild(old)
