@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Reflection
 Imports System.Xml
 
 ''' <summary>
@@ -71,14 +70,6 @@ Public Class AdminTests
         Dialogs.After(200, wait)
     End Sub
 
-    Private Shared Function Nodes(ByVal c As TreeNodeCollection) As IEnumerable(Of TreeNode)
-        Return c.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
-    End Function
-
-    Private Shared Sub ClickNode(ByVal n As TreeNode)
-        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(n.TreeView, {New TreeNodeMouseClickEventArgs(n, MouseButtons.Left, 1, 0, 0)})
-    End Sub
-
     Private Shared Function Grid(ByVal f As Form) As AxFPUSpreadADO.AxfpSpread
         Return CType(Dialogs.Item(f, "FPS"), AxFPUSpreadADO.AxfpSpread)
     End Function
@@ -129,7 +120,7 @@ Public Class AdminTests
     ' Browse's picker: the typed site retrieved, its node clicked, Confirm.
     Private Shared Sub PickSite(ByVal d As Dialogs)
         d.On("fChooseSharePointList", Sub(f) Retrieve(f, Site, Sub()
-                                                                  ClickNode(Nodes(CType(Dialogs.Item(f, "tvSites"), TreeView).Nodes).First())
+                                                                  Dialogs.ClickNode(Dialogs.Item(f, "tvSites"), CType(Dialogs.Item(f, "tvSites"), TreeView).Nodes(0).Text)
                                                                   Dialogs.Click(f, "cmdConfirm")
                                                               End Sub))
     End Sub
@@ -189,7 +180,7 @@ Public Class AdminTests
              Sub(f) Retrieve(f, Site.Replace("/sites/kb", "/sites/none"), Sub()
                  CType(Dialogs.Item(f, "chkShowSubsites"), CheckBox).Checked = True
                  Retrieve(f, Site, Sub()
-                                       Log("TREE", String.Join(",", Nodes(CType(Dialogs.Item(f, "tvSites"), TreeView).Nodes).Select(Function(n) n.Text)))
+                                       Log("TREE", String.Join(",", Dialogs.AllNodes(CType(Dialogs.Item(f, "tvSites"), TreeView).Nodes).Select(Function(n) n.Text)))
                                        Retrieve(f, Site & "/Lists/TeamKBSettings")
                                    End Sub)
              End Sub))

@@ -133,7 +133,7 @@ Public Class ClientTests
                                           Dialogs.Click(f, "cmdRetrieveLists")
                                           ' Retrieve fills the tree from a timer.
                                           Dialogs.After(3000, Sub()
-                                                                  ClickNode(Dialogs.Item(f, "tvSites"), "TeamKBSettings")
+                                                                  Dialogs.ClickNode(Dialogs.Item(f, "tvSites"), "TeamKBSettings")
                                                                   Dialogs.Click(f, "cmdConfirm")
                                                               End Sub)
                                       End Sub)
@@ -173,8 +173,8 @@ Public Class ClientTests
         g.SaveTemplatesToRegistry()
         d.On("frmSelectKB", Sub(f)
                                 Show(f)
-                                ClickNode(Dialogs.Item(f, "tvKB"), CType(Dialogs.Item(f, "tvKB"), TreeView).Nodes(0).Text)
-                                ClickNode(Dialogs.Item(f, "tvKB"), p(0))
+                                Dialogs.ClickNode(Dialogs.Item(f, "tvKB"), CType(Dialogs.Item(f, "tvKB"), TreeView).Nodes(0).Text)
+                                Dialogs.ClickNode(Dialogs.Item(f, "tvKB"), p(0))
                                 CType(Dialogs.Item(f, p(1)), RadioButton).Checked = True
                                 If p(2) <> "" Then CType(Dialogs.Item(f, p(2)), RadioButton).Checked = True
                                 CType(Dialogs.Item(f, "chkSendDirectly"), CheckBox).Checked = (p(3) = "1")
@@ -218,21 +218,6 @@ Public Class ClientTests
         Return s
     End Function
 
-    ' A mouse click on the tree node with that text.
-    Private Shared Sub ClickNode(ByVal tree As Object, ByVal text As String)
-        Dim tv As TreeView = CType(tree, TreeView)
-        Dim node As TreeNode = All(tv.Nodes).First(Function(n) n.Text = text)
-        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
-    End Sub
-
-    Private Shared Function All(ByVal nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
-        Dim l As New List(Of TreeNode)
-        For Each n As TreeNode In nodes
-            l.Add(n)
-            l.AddRange(All(n.Nodes))
-        Next
-        Return l
-    End Function
 #End Region
 
 #Region "Reading the results"

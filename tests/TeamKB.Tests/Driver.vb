@@ -105,6 +105,18 @@ Public Class Dialogs
         If TypeOf target Is ToolStripItem Then DirectCast(target, ToolStripItem).PerformClick() Else DirectCast(target, Button).PerformClick()
     End Sub
 
+    ''' <summary>A mouse click on the first node of the tree, at any depth, with that text.</summary>
+    Public Shared Sub ClickNode(ByVal tree As Object, ByVal text As String)
+        Dim tv As TreeView = CType(tree, TreeView)
+        Dim node As TreeNode = AllNodes(tv.Nodes).First(Function(n) n.Text = text)
+        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
+    End Sub
+
+    ''' <summary>The nodes of a tree at every depth, each before its children.</summary>
+    Public Shared Function AllNodes(ByVal nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
     ''' <summary>Runs an action after a delay, inside the program's message loop (for forms that load in the background).</summary>
     Public Shared Sub After(ByVal ms As Integer, ByVal act As Action)
         Dim t As New Timer With {.Interval = ms}
