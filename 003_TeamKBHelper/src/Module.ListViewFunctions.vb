@@ -102,8 +102,8 @@ Module mListViewFunctions
                 ' "9", where a text comparison would put it first. Mixed values fall through to
                 ' the date check and then to text.
                 If IsNumeric(string_x) And IsNumeric(string_y) Then
-                    Dim dbl_x As Double = Val(string_x)
-                    Return dbl_x.CompareTo(Val(string_y))
+                    Dim dbl_x As Double = CDbl(string_x)
+                    Return dbl_x.CompareTo(CDbl(string_y))
                 ElseIf IsDate(string_x) And IsDate(string_y) Then
                     Dim date_x As DateTime = DateTime.Parse(string_x)
                     Return date_x.CompareTo(DateTime.Parse(string_y))
@@ -114,8 +114,8 @@ Module mListViewFunctions
                 'decending
                 If IsNumeric(string_x) And IsNumeric(string_y) Then
                     ' Descending swaps the operands instead of negating the result.
-                    Dim dbl_x As Double = Val(string_y)
-                    Return dbl_x.CompareTo(Val(string_x))
+                    Dim dbl_x As Double = CDbl(string_y)
+                    Return dbl_x.CompareTo(CDbl(string_x))
                 ElseIf IsDate(string_x) And IsDate(string_y) Then
                     Dim date_x As DateTime = DateTime.Parse(string_y)
                     Return date_x.CompareTo(DateTime.Parse(string_x))
