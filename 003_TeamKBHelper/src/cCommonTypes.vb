@@ -106,13 +106,12 @@ Error_Handler:
                 If Not i Is Nothing Then
                     With i
                         x = EncodeValue(.FieldName) & ";"
-                        ' CLng requires FieldType to be numeric text, so a type such as "Choice"
-                        ' raises an error and the function returns Nothing. Only name and type are
-                        ' written; SharePointField is not.
-                        x = x & CStr(CLng(.FieldType))
+                        ' Name, type and SharePoint field, as FromString reads them back; the type
+                        ' is written as it is, such as "Choice".
+                        x = x & .FieldType & ";" & EncodeValue(.SharePointField)
                     End With
-                    ' Records are joined with ":", e.g. two fields with types 1 and 2 give
-                    ' "encA;1:encB;2".
+                    ' Records are joined with ":", e.g. two fields of type Text give
+                    ' "encA;Text;encX:encB;Text;encY".
                     If returnvalue <> "" Then
                         returnvalue = returnvalue & ":" & x
                     Else
