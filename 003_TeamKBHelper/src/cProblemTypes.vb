@@ -24,9 +24,11 @@ Public Class cProblemTypes
                 .ProblemCategory = DecodeValue(Trim(Attributes(1)))
             End With
             ' The key is type followed by category, so a repeated pair keeps the first one loaded.
-            If Not dicList.ContainsKey(i.ProblemType & i.ProblemCategory) Then
+            ' An entry whose category cannot be read (no ";", or empty text) is not added.
+            If Err.Number = 0 And Not dicList.ContainsKey(i.ProblemType & i.ProblemCategory) Then
                 dicList.Add(i.ProblemType & i.ProblemCategory, i)
             End If
+            Err.Clear()
         Next
 
         Err.Clear()

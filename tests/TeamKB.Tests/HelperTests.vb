@@ -43,6 +43,11 @@ Public Class HelperTests
             Assert.Equal({"Network", "Printer"}, t.ProblemCategoriesList.OrderBy(Function(x) x))
             Assert.Equal({"No signal", "Paper jam", "Toner|low;#SEP#"}, t.ProblemTypesList.OrderBy(Function(x) x))
 
+            ' Before the first sync the local copy has no problem types.
+            Dim unsynced As New cGlobalSettings
+            unsynced.ReadGeneralSettings()
+            Assert.Empty(unsynced.dicProblemTypes.dicList)
+
             SyncTeamSettingsFromSharePointList()
             Dim local As New cGlobalSettings
             local.ReadGeneralSettings()
