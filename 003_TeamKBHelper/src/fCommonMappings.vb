@@ -290,11 +290,11 @@ ErrHandler:
         If Not (objSharePoint Is Nothing) Then
             strMethod = "<Method ID='1' Cmd='Update'>"
             strMethod = strMethod & "<Field Name='ID'>" & strReportID & "</Field>"
-            strMethod = strMethod & "<Field Name ='" & strName & "' Type='Lookup'>" & strvalue & "</Field>"
+            strMethod = strMethod & "<Field Name ='" & System.Security.SecurityElement.Escape(strName) & "' Type='Lookup'>" & System.Security.SecurityElement.Escape(strvalue) & "</Field>"
             strMethod = strMethod & "</Method>"
             ' The method XML is written with single quotes and then converted to double quotes.
-            ' The replacement covers the whole string, so any apostrophe inside strName or
-            ' strvalue becomes a double quote too.
+            ' strName and strvalue are escaped above, so their own quotes, apostrophes, ampersands
+            ' and angle brackets stay as they are.
             strMethod = Replace(strMethod, "'", Chr(34))
             xNode = objSharePoint.UpdateListItems(strMethod)
 
@@ -467,6 +467,7 @@ ErrHandler:
                             Call populateFieldsToChoiceFieldSP(tCaseListSiteURL, tCaseListName, tCaseListGUID, strChoiceSPField, tSPField, varChoice)
                         End If
                         Err.Clear()
+                        On Error GoTo ErrHandler
                     End If
                 ElseIf tDataType = "Note" Then
                     ' HTMLBody and Outlook fields with the CF_ prefix are the only Note fields
@@ -653,9 +654,10 @@ ErrHandler:
             If ConfigureListSetting Is Nothing Then
                 ConfigureListSetting = New cConfiguredList
             End If
-            ' The mappings are cleared first. If the list already has a stored entry, the form
-            ' then uses that stored object itself, so later edits change the same instance.
-            ConfigureListSetting.Mappings = New cMappings
+            ' A new entry, so the one of the list shown before (stored under its own key) is kept.
+            ' If the list already has a stored entry, the form then uses that stored object
+            ' itself, so later edits change the same instance.
+            ConfigureListSetting = New cConfiguredList With {.Mappings = New cMappings}
 
             'Load the existing mappings of the selected list
             strSelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)
