@@ -236,13 +236,15 @@ L0:
 
     ''' <summary>
     ''' Adds to the existing entries without clearing them, and the first entry with a given Name
-    ''' wins. Every ":" segment needs at least three ";" parts. Otherwise the index error stops
-    ''' parsing, and the segments already read stay added.
+    ''' wins. Empty text, which ToStringText gives for no fields, adds nothing. Every ":" segment
+    ''' needs at least three ";" parts. Otherwise the index error stops parsing, and the segments
+    ''' already read stay added.
     ''' </summary>
     Public Sub FromString(StringToParse As String)
         On Error GoTo L0
         Dim objSPField As cSharePointField
         Dim strArray, strBatch, strCells
+        If StringToParse = "" Then Exit Sub
         strArray = Split(StringToParse, ":")
         For Each strBatch In strArray
             strCells = Split(strBatch, ";")
