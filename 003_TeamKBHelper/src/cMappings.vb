@@ -38,14 +38,12 @@ L0:
                 Select Case strSharePointField
                     Case "ID"
                         GetOutlookField = "ID"
-                        Exit For
                     Case "Created"
                         GetOutlookField = "Created"
                     Case "Modified"
                         GetOutlookField = "Modified"
                     Case "Author"
                         GetOutlookField = "Author"
-                        Exit For
                 End Select
             End If
         Next

@@ -7,7 +7,7 @@ Public Class cSingleList
 
     ''' <summary>
     ''' Splits on ":", decoding and trimming each part. Adds to the current entries without clearing
-    ''' them, and skips empty parts and duplicates.
+    ''' them, and skips parts that are empty or only spaces, and duplicates.
     ''' </summary>
     Public Sub FromString(strLists As String)
         Dim strPath As String = ""
@@ -16,7 +16,7 @@ Public Class cSingleList
         If strLists <> "" Then
             arrPaths = Split(strLists, ":")
             For Each objPath In arrPaths
-                If objPath <> "" Then
+                If Trim(objPath) <> "" Then
                     strPath = Trim(DecodeValue(objPath))
                     If Not dicList.ContainsKey(strPath) Then dicList.Add(strPath, strPath)
                 End If
