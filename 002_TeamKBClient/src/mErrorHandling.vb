@@ -26,6 +26,8 @@ Public Module mErrorHandling
     ''' </summary>
     Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
 1:      Dim strReportText As String
+        ' The caller's error is read before On Error, which clears it.
+        Dim strSource As String = Err.Source
 2:      On Error GoTo L1
 3:      Err.Clear()
 
@@ -37,7 +39,7 @@ Public Module mErrorHandling
 8:      strReportText = strReportText & "In Outlook version: " & TeamKBHelper.OutlookVersion & vbCrLf
 9:      strReportText = strReportText & "At Line: " & intErrorLine & vbCrLf
 10:     strReportText = strReportText & "In Function: " & strSubRoutine & vbCrLf
-11:     strReportText = strReportText & "Source: " & Err.Source & vbCrLf
+11:     strReportText = strReportText & "Source: " & strSource & vbCrLf
 12:     strReportText = strReportText & "Exception Number: " & intErrorNumber & vbCrLf
 13:     strReportText = strReportText & "Exception Description: " & strErrorDescription & vbCrLf
 14:     strReportText = strReportText & "OS:" & My.Computer.Info.OSVersion & " (" & My.Computer.Info.OSPlatform & ")" & vbCrLf
@@ -76,7 +78,6 @@ L1:
 10:             On Error Resume Next
 11:             .Save()
 12:             .Display()
-13:             Err.Clear()
 14:         End With
 15:         sna = Nothing
 16:         If Err.Number <> 0 Then

@@ -19,6 +19,8 @@ Module modErrorHandling
     ''' an error back into the code that called it.
     ''' </summary>
     Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
+        ' The caller's error is read before On Error, which clears it.
+        Dim strSource As String = Err.Source
         On Error GoTo CatchException
 
         Err.Clear()
@@ -27,7 +29,7 @@ Module modErrorHandling
         strExceptionReport = strExceptionReport & "In Outlook version: " & OutlookVersion() & vbNewLine
         strExceptionReport = strExceptionReport & "At Line: " & intErrorLine & vbNewLine
         strExceptionReport = strExceptionReport & "In Function: " & strSubRoutine & vbNewLine
-        strExceptionReport = strExceptionReport & "Source: " & Err.Source & vbNewLine
+        strExceptionReport = strExceptionReport & "Source: " & strSource & vbNewLine
         strExceptionReport = strExceptionReport & "Exception Number: " & intErrorNumber & vbNewLine
         strExceptionReport = strExceptionReport & "Exception Description: " & strErrorDescription & vbNewLine
 

@@ -28,6 +28,8 @@ Module modErrorHandling
     ''' </summary>
     Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
         Dim strErrorMessage As String
+        ' The caller's error is read before On Error, which clears it.
+        Dim strSource As String = Err.Source
         On Error GoTo Error_Handler
 
         Err.Clear()
@@ -47,7 +49,7 @@ Module modErrorHandling
         strErrorMessage = strErrorMessage & "In Function: " & _
             strSubRoutine & vbNewLine
         strErrorMessage = strErrorMessage & "Source: " & _
-            Err.Source & vbNewLine
+            strSource & vbNewLine
         strErrorMessage = strErrorMessage & "Exception Number: " & _
             CStr(intErrorNumber) & vbNewLine
         strErrorMessage = strErrorMessage & "Exception Description: " & _
@@ -90,7 +92,6 @@ Error_Handler:
                 On Error Resume Next
                 .Save()
                 .Display()
-                Err.Clear()
             End With
             ocustItem2Send = Nothing
             If Not (Err.Number = 0) Then
