@@ -162,7 +162,7 @@ HandleError:
 
             If filename <> "" Then
                 ' The old file is deleted first, and the file is written only if that delete
-                ' raised no error. Write errors are silently ignored.
+                ' raised no error. A failed delete or write is reported.
                 If My.Computer.FileSystem.FileExists(filename) Then
                     On Error Resume Next
                     My.Computer.FileSystem.DeleteFile(filename)
@@ -173,6 +173,7 @@ HandleError:
                     On Error Resume Next
                     My.Computer.FileSystem.WriteAllText(filename, SettingsURL, False)
                 End If
+                If Err.Number <> 0 Then subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SettingsData.cmdExportURLToFile_Click")
 
             End If
 
