@@ -9,13 +9,18 @@ Public Class HTMLEditor
         Try
             ' Design mode only works once the document exists, so the markup is loaded before it
             ' is switched on, and the document is captured last. Any failure here is swallowed and
-            ' leaves dodCurrDoc unset until Load assigns it.
+            ' leaves dodCurrDoc unset until Load assigns it; DocumentCompleted switches design mode
+            ' on once the markup has loaded.
             ieeEditor.DocumentText = "<html><head><style>p { font-family: Arial;font-size: 9pt;}</style></head><body><p></p></body></html>"
             ieeEditor.ActiveXInstance.document.designmode = "On"
             dodCurrDoc = ieeEditor.Document
         Catch
         End Try
 
+    End Sub
+
+    Private Sub ieeEditor_DocumentCompleted(ByVal sender As Object, ByVal e As WebBrowserDocumentCompletedEventArgs) Handles ieeEditor.DocumentCompleted
+        ieeEditor.ActiveXInstance.document.designmode = "On"
     End Sub
 
     ''' <summary>
