@@ -95,8 +95,9 @@ Public Module mMain
 
 113:                    ReplyEmailWithKB(RootFolderStoreID, sSender)
 114:                End If
-                    ' These early returns do not run the steps at L0.
-                    Exit Sub
+                    ' The steps at L0 close the progress dialog that the reply may leave open. The
+                    ' Templates return below does not run them.
+                    GoTo L0
                 ElseIf InStr(strParams, "Templates") > 0 Then
                     ' The progress dialog is closed first so it does not sit over the modal form.
                     EndProgressDialog()
@@ -152,8 +153,8 @@ Public Module mMain
                 End If
 174:        End If
 175:    End If
-' Common exit, reached by falling through and by GoTo L0 when the list key is not found in the
-' team settings.
+' Common exit, reached by falling through, after a reply and by GoTo L0 when the list key is not
+' found in the team settings.
 L0:
 176:    EndProgressDialog()
 177:    subEnd()
