@@ -596,7 +596,9 @@ ErrorHandler:
             strKey = GetKeyForSelectedList(strSelectedList)
             On Error Resume Next
             ' Must be set before each retrieval, because article keys and tree filtering read
-            ' mVariables.objSelectedConfigureList.
+            ' mVariables.objSelectedConfigureList. A key missing from the team settings leaves it
+            ' Nothing, so no list is searched.
+            objSelectedConfigureList = Nothing
             objSelectedConfigureList = objTeamSettings.objConfiguredListsKB.DicList.Item(strKey)
             Err.Clear()
             If Not objSelectedConfigureList Is Nothing Then
@@ -611,6 +613,7 @@ ErrorHandler:
                 If strSelectedList <> "All" Then
                     strKey = GetKeyForSelectedList(CStr(cmbSharePointLists.Items.Item(i)))
                     On Error Resume Next
+                    objSelectedConfigureList = Nothing
                     objSelectedConfigureList = objTeamSettings.objConfiguredListsKB.DicList.Item(strKey)
                     Err.Clear()
 

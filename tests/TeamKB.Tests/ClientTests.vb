@@ -200,6 +200,10 @@ Public Class ClientTests
                                     Show(f)
                                     Console.WriteLine("FOUND " & q & " = " & Articles(CType(Dialogs.Item(f, "tvKB"), TreeView).Nodes, ""))
                                 Next
+                                ' The team has dropped the list since the Client's copy was made: it is no longer searched.
+                                objTeamSettings.objConfiguredListsKB.DicList.Remove(GetKeyName(Site, "KB"))
+                                Show(f)
+                                Console.WriteLine("DROPPED = " & Articles(CType(Dialogs.Item(f, "tvKB"), TreeView).Nodes, ""))
                                 Dialogs.Click(f, "cmdCancel")
                             End Sub)
     End Sub
@@ -403,6 +407,7 @@ Public Class ClientTests
             Assert.Contains("FOUND 0|ab = " & vbLf, output)
             Assert.Contains("FOUND 1|Hardware|Printer = Hardware/Printer/[1] Printer jams;" & vbLf, output)
             Assert.Contains("FOUND 1|Software| = Software/Email/[2] Mail: quota full?;" & vbLf, output)
+            Assert.Contains("DROPPED = " & vbLf, output)
             Assert.Equal(0, MailCount(s, "Drafts"))
         End Using
     End Sub
