@@ -297,10 +297,11 @@ ErrorHandler:
         End If
     End Sub
     ''' <summary>
-    ''' Closing through the title bar leaves no selected ID.
+    ''' Closing through the title bar leaves no selected ID and no article.
     ''' </summary>
     Private Sub frmSelectKB_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         SelectedID = ""
+        objKB = Nothing
     End Sub
     ''' <summary>
     ''' Settings are saved on every close. Hide keeps the instance usable.

@@ -159,7 +159,7 @@ Public Class ClientTests
     End Sub
 
     ' frmSelectKB answered from "pick": "article|format option|naming option|send directly 0/1|templates 0/1",
-    ' with reply templates that hold every tag.
+    ' with reply templates that hold every tag; a sixth field "x" closes it with the title bar instead of Insert.
     Public Shared Sub Reply(ByVal d As Dialogs)
         Seed("synced")
         Dim p As String() = Param("pick").Split("|"c)
@@ -180,7 +180,7 @@ Public Class ClientTests
                                 CType(Dialogs.Item(f, "chkSendDirectly"), CheckBox).Checked = (p(3) = "1")
                                 ' "unreachable": the list's site stops answering between the search and Insert.
                                 If Param("unreachable") <> "" Then objTeamSettings.objConfiguredListsKB.DicList(GetKeyName(Site, "KB")).ListSiteURL = "http://127.0.0.1:9/sites/kb"
-                                Dialogs.Click(f, "cmdInsert")
+                                If p.Length > 5 Then f.Close() Else Dialogs.Click(f, "cmdInsert")
                             End Sub)
     End Sub
 
@@ -382,6 +382,10 @@ Public Class ClientTests
             Dim url As String = s.SiteUrl & "/Lists/KB/DispForm.aspx?id=1"
             Assert.Contains("U[1|Jane Doe||Printer jams|RE: Printer jams|Hardware|Printer|", link)
             Assert.Contains("|<br><br><a href='" & url & "'><b>KB #1 - Printer jams</b></a>]<br><br>", link)
+            Assert.Equal(1, MailCount(s, "Drafts"))
+
+            ' An article clicked, then the chooser closed with its title bar: no reply.
+            RunReply(s, "[1] Printer jams|optHTML||0|1|x", "Drafts")
             Assert.Equal(1, MailCount(s, "Drafts"))
         End Using
     End Sub
