@@ -121,14 +121,14 @@ Public Class frmSelectKB
                         End If
                     Next
                     'load to the tree view
-                    LoadAllArticlesToTreeview(strList)
+                    LoadAllArticlesToTreeview(strList, strCaseProblemCategory, strCaseProblemType)
                 End If
             End If
         End If
 
         Me.Cursor = Cursors.Default
         lblWarning.Visible = False
-        Exit Function
+        Return intCount
 ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "KB.RetreiveAllKBsFromSharePointList")
     End Function
@@ -572,9 +572,10 @@ ErrorHandler:
 
         lblWarning.Text = "Please Wait... retrieving KB articles"
         lblWarning.Visible = True
-        ' Each search starts from an empty dictionary and tree. Results accumulate only across the
-        ' lists of one "All" search.
+        ' Each search starts from an empty dictionary, tree and total. Results accumulate only across
+        ' the lists of one "All" search.
         dicList.Clear()
+        intTotalTicketsFound = 0
         tvKB.Nodes.Clear()
         strSelectedList = cmbSharePointLists.Text
 
