@@ -572,10 +572,12 @@ ErrorHandler:
 
         lblWarning.Text = "Please Wait... retrieving KB articles"
         lblWarning.Visible = True
-        ' Each search starts from an empty dictionary, tree and total. Results accumulate only across
-        ' the lists of one "All" search.
+        ' Each search starts from an empty dictionary, tree and total, with no article chosen.
+        ' Results accumulate only across the lists of one "All" search.
         dicList.Clear()
         intTotalTicketsFound = 0
+        SelectedID = ""
+        objKB = Nothing
         tvKB.Nodes.Clear()
         strSelectedList = cmbSharePointLists.Text
 

@@ -184,11 +184,15 @@ Public Class ClientTests
                             End Sub)
     End Sub
 
-    ' Searches of frmSelectKB with each filter, the articles found printed as tree paths; then Cancel.
+    ' Searches of frmSelectKB with each filter, the articles found printed as tree paths (Insert tried after them
+    ' with no article clicked since); then Cancel.
     Public Shared Sub Search(ByVal d As Dialogs)
         Seed("synced")
         d.On("frmSelectKB", Sub(f)
                                 Dim filter As ComboBox = CType(Dialogs.Item(f, "cmbSearchFields"), ComboBox)
+                                ' An article clicked before the searches below is not chosen after them: Insert then refuses.
+                                Show(f)
+                                Dialogs.ClickNode(Dialogs.Item(f, "tvKB"), "[1] Printer jams")
                                 For Each q As String In {"2|", "0|paper", "0|EMAIL", "0|2", "0|ab", "1|Hardware|Printer", "1|Software|"}
                                     Dim a As String() = q.Split("|"c)
                                     filter.SelectedIndex = CInt(a(0))
@@ -200,6 +204,8 @@ Public Class ClientTests
                                     Show(f)
                                     Console.WriteLine("FOUND " & q & " = " & Articles(CType(Dialogs.Item(f, "tvKB"), TreeView).Nodes, ""))
                                 Next
+                                Dialogs.Click(f, "cmdInsert")
+                                Console.WriteLine("INSERT " & Dialogs.Item(f, "lblWarning").Text)
                                 ' The team has dropped the list since the Client's copy was made: it is no longer searched.
                                 objTeamSettings.objConfiguredListsKB.DicList.Remove(GetKeyName(Site, "KB"))
                                 Show(f)
@@ -411,6 +417,7 @@ Public Class ClientTests
             Assert.Contains("FOUND 0|ab = " & vbLf, output)
             Assert.Contains("FOUND 1|Hardware|Printer = Hardware/Printer/[1] Printer jams;" & vbLf, output)
             Assert.Contains("FOUND 1|Software| = Software/Email/[2] Mail: quota full?;" & vbLf, output)
+            Assert.Contains("INSERT Please select a KB item to insert!", output)
             Assert.Contains("DROPPED = " & vbLf, output)
             Assert.Equal(0, MailCount(s, "Drafts"))
         End Using
