@@ -14,6 +14,7 @@ Public Class fChooseSharePointList
     Public blnManagerMode As Boolean = False
     Public blnLoadSavedListSettings As Boolean = True '// whether to load the saved list from the settings or not
     Public intListType As Integer = 0
+    Private blnRetrieving As Boolean '// a timed retrieval is running
 
     ''' <summary>
     ''' The GUID is left as it was. Callers should test the name or the URL.
@@ -130,11 +131,12 @@ L0:
         lblWarning.Text = "Please wait... connecting to site!"
         lblWarning.Visible = True
 
-        ' At start-up the shortcut is skipped. Otherwise an address that already names a list
-        ' selects it and hides the dialog without building the tree.
+        ' At start-up the shortcut is skipped. Otherwise an address that already names a list the
+        ' tree would show (only TeamKBSettings in settings mode, any other list otherwise) selects
+        ' it and hides the dialog without building the tree.
         If Not blnStartUp Then
             If objSharePoint.ServerPath <> "" Then
-                If strListName <> "" Then
+                If strListName <> "" And (LCase(strListName) = LCase("TeamKBSettings")) = blnSelectSettingsList Then
                     If IsDirectSharePointListPath(objSharePoint, strListName) Then
                         SelectList()
                         Exit Sub
@@ -424,10 +426,15 @@ L0:
     Private Sub tmrRetrieve_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrRetrieve.Tick
         On Error GoTo L0
 
+        ' A retrieval still running (its DoEvents let this tick in) is not cut short: the timer
+        ' stays on and the new request runs once it has ended.
+        If blnRetrieving Then Exit Sub
         ' Stopped first so the retrieval runs once per request, not every 1000 ms.
         tmrRetrieve.Stop()
         tmrRetrieve.Enabled = False
+        blnRetrieving = True
         RetreiveSharePointList(False)
+        blnRetrieving = False
         lblWait.Visible = False
         pb.Visible = False
 
