@@ -784,6 +784,11 @@ RemoveFilesFromSharePointItem_Error:
                     objAttachmentPair = New cNameValuePair
                     On Error Resume Next
                     strAttachmentName = getSharePointFriendlyFileName(objAttachment.FileName)
+                    ' A name an earlier attachment already took (e.g. "a#1.txt" and "a1.txt") gets a
+                    ' number in front, so neither file overwrites the other.
+                    Do While dictAttachments.ContainsKey(LCase(strAttachmentName))
+                        strAttachmentName = dictAttachments.Count & "_" & strAttachmentName
+                    Loop
                     strSaveAttachmentPath = strNewDir & "\" & strAttachmentName
                     If My.Computer.FileSystem.FileExists(strSaveAttachmentPath) Then My.Computer.FileSystem.DeleteFile(strSaveAttachmentPath)
                     objAttachment.SaveAsFile(strSaveAttachmentPath)

@@ -332,6 +332,16 @@ Public Class ClientTests
             Assert.Equal({"logo.png", "manual.pdf"}, Directory.GetFiles(Path.Combine(s.SharePoint.DataFolder, "sites", "kb", "Lists", "KB", "Attachments", "4")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
             Assert.Equal("95004", s.RegistryValue("", "lngMessageCode"))
             Assert.EndsWith("/Lists/KB/DispForm.aspx?ID=4", Opened(s))
+
+            ' Two attachments whose names are the same once made fit for SharePoint: both are kept.
+            Dim inbox As String = Path.Combine(s.Home, "TeamKBOutlookStore", Mailbox, "Inbox")
+            Directory.CreateDirectory(Path.Combine(inbox, "minutes.files"))
+            File.WriteAllText(Path.Combine(inbox, "minutes.files", "minutes #1.txt"), "first")
+            File.WriteAllText(Path.Combine(inbox, "minutes.files", "minutes 1.txt"), "second")
+            File.WriteAllText(Path.Combine(inbox, "minutes.txt"), "Subject: Minutes" & vbLf & "From: Jane Doe <jane@example.com>" & vbLf &
+                "Attachment: minutes #1.txt" & vbLf & "Attachment: minutes 1.txt" & vbLf & vbLf & "The minutes.")
+            Quiet(s.Run("TeamKBClient", "100|Mailbox*-*jane|Inbox/minutes.txt|Hardware|Printer|" & Key(s), "TeamKB.Tests.ClientTests.Synced"))
+            Assert.Equal({"1_minutes 1.txt second", "minutes 1.txt first"}, Directory.GetFiles(Path.Combine(s.SharePoint.DataFolder, "sites", "kb", "Lists", "KB", "Attachments", "5")).Select(Function(f) Path.GetFileName(f) & " " & File.ReadAllText(f)).OrderBy(Function(f) f))
         End Using
     End Sub
 
