@@ -1402,10 +1402,10 @@ GetExistingTimeSpentFromSharePointTicket_Error:
             Exit Function
         End If
 
-        ' This branch runs before the SitePages one. For example, "/site/SitePages/Home.aspx"
-        ' gives "/site/SitePages/", so the next branch only sees addresses without ".aspx".
+        ' Pages inside SitePages are left to the next branch, so "/site/SitePages/Home.aspx" does
+        ' not give "/site/SitePages/".
         lPos = InStrRev(LCase(strRawURL), ".aspx")
-        If lPos > 0 Then
+        If lPos > 0 And InStr(LCase(strRawURL), "/sitepages/") = 0 Then
             'last page and last listname
             lPos = InStrRev(LCase(strRawURL), "/")
             If lPos > 0 Then
@@ -1415,12 +1415,13 @@ GetExistingTimeSpentFromSharePointTicket_Error:
             End If
         End If
 
+        ' Example: "/site/SitePages/Home.aspx" gives "/site/".
         intQPos = InStr(LCase(strRawURL), "/sitepages/")
         If intQPos > 0 Then
             'remove the aspx to find last folder name
-            strFolder = Left(strRawURL, intQPos - 1)
+            strFolder = Left(strRawURL, intQPos)
             intLastSlash = InStrRev(strFolder, "/")
-            'remove list name/form name
+            'remove SitePages and the page name
             strNewURL = Left(strRawURL, intLastSlash)
             GetSiteURLAndListName = strNewURL
             Exit Function

@@ -181,7 +181,11 @@ Public Class AdminTests
                  CType(Dialogs.Item(f, "chkShowSubsites"), CheckBox).Checked = True
                  Retrieve(f, Site, Sub()
                                        Log("TREE", String.Join(",", Dialogs.AllNodes(CType(Dialogs.Item(f, "tvSites"), TreeView).Nodes).Select(Function(n) n.Text)))
-                                       Retrieve(f, Site & "/Lists/TeamKBSettings")
+                                       ' A page of the site's SitePages library names the site.
+                                       Retrieve(f, Site & "/SitePages/Home.aspx", Sub()
+                                                                                       Log("PAGE", Txt(f, "txtSiteURL") & " " & CType(Dialogs.Item(f, "tvSites"), TreeView).Nodes.Count)
+                                                                                       Retrieve(f, Site & "/Lists/TeamKBSettings")
+                                                                                   End Sub)
                                    End Sub)
              End Sub))
     End Sub
@@ -355,6 +359,7 @@ Public Class AdminTests
             Dim out As String = Run(s, "0", "Picker")
             Assert.Contains("FORM login | Connect to '127.0.0.1:" & s.SharePoint.Port & "/sites/none'.", out)
             Assert.Contains("TREE=KB (" & s.SiteUrl & "),TeamKBSettings,Support (" & s.SiteUrl & "/support)", out)
+            Assert.Contains("PAGE=" & s.SiteUrl & "/ 1", out)
             Assert.Contains("BOX=" & s.SiteUrl & "/Lists/TeamKBSettings", out)
         End Using
     End Sub
