@@ -274,6 +274,7 @@ NewField_Error:
         fs.Close()
         Return data
 FileToByte_Error:
+        If Not fs Is Nothing Then fs.Close()
         MsgBox("File error: " & Err.Description)
     End Function
 
@@ -356,9 +357,8 @@ AssignSharePointPathAndName_Error:
         End If
         Dim strValue As String = objBodyNamePair.FieldValue
 
-        ' This is True before any field is added, so the later blnUpdateFields check always
-        ' passes. The update is sent even when the body is blank and no optional pair is given.
-        blnUpdateFields = True
+        ' Set by each field added, so a blank body with no optional pair sends no update.
+        blnUpdateFields = False
         On Error GoTo UpdateCaseBodyInSharePoint_Error
         If objSharePoint Is Nothing = False Then
             strItemXML = Replace("<Method ID='1' Cmd='Update'>", "'", Chr(34))
@@ -386,6 +386,7 @@ AssignSharePointPathAndName_Error:
             End If
             If TimeSpentNamePairValue Is Nothing = False Then
                 strItemXML = strItemXML & fncAddField(TimeSpentNamePairValue.FieldName, TimeSpentNamePairValue.FieldValue)
+                blnUpdateFields = True
             End If
             strItemXML = strItemXML & "</Method>"
 
@@ -675,10 +676,10 @@ SharePointOperation_Error:
                     strFileName = My.Computer.FileSystem.GetName(objAttachment.FieldValue)
 
                     On Error Resume Next
-                    ' Upload errors are not passed back to the caller.
+                    ' Upload errors are not passed back to the caller; the local copy is then kept.
                     objSharePoint.objSOAPLists.AddAttachment(ListID, strID, strFileName, FileToByte(objAttachment.FieldValue))
                     'only files which have been cut to the KB folder should be deleted
-                    If objAttachment.CID = "" Then
+                    If objAttachment.CID = "" And Err.Number = 0 Then
                         On Error Resume Next
                         My.Computer.FileSystem.DeleteFile(objAttachment.FieldValue)
                         Err.Clear()
