@@ -122,6 +122,8 @@ Public Module mExportToWordDocument
                 ' outcome leaves the loop.
                 While 1
                     strTempSaveFile = strOutputFile & strFileExt
+                    ' A file left under this name by an earlier export would pass for this save.
+                    If My.Computer.FileSystem.FileExists(strTempSaveFile) Then My.Computer.FileSystem.DeleteFile(strTempSaveFile)
                     ' Fixed formats go through ExportAsFixedFormat first, and SaveAs is only tried
                     ' when that export fails.
                     If wdSaveFormat = typExportToFile.wdFormatPDF Or wdSaveFormat = typExportToFile.wdFormatXPS Then
@@ -136,7 +138,6 @@ Public Module mExportToWordDocument
 
                     On Error Resume Next
                     objWordDoc.SaveAs(strTempSaveFile, wdSaveFormat)
-                    Err.Clear()
 
                     If Not My.Computer.FileSystem.FileExists(strTempSaveFile) Then
                         If Err.Number = 4198 And (strFileExt = ".pdf" Or strFileExt = ".xps") Then
@@ -224,7 +225,8 @@ CatchException:
         On Error GoTo CatchException
 
         ' Output is written to the temp folder under the given name. An existing file there is
-        ' deleted first, so the existence check after saving reflects this run.
+        ' deleted first; the one with the format's extension is deleted before saving, so the
+        ' existence check after saving reflects this run.
         strTempFile = fncClearEndSlash(fncGetTempPath()) & "\" & strOutputFileName
         On Error Resume Next
         If My.Computer.FileSystem.FileExists(strTempFile) Then
