@@ -178,14 +178,16 @@ subError:
                 posImg = InStr(posImg, strText, "<img")
 18:
                 ' Double quotes are tried first; single quotes are used only when no src=" follows
-                ' the tag start.
+                ' the tag start within the tag.
                 posAttribute = InStr(posImg, strText, "src=""")
+                If posAttribute > InStr(posImg, strText, ">") Then posAttribute = 0
 19:
                 strQuote = """"
 20:
                 If posAttribute = 0 Then
 21:
                     posAttribute = InStr(posImg, strText, "src='")
+                    If posAttribute > InStr(posImg, strText, ">") Then posAttribute = 0
 22:
                     strQuote = "'"
 23:

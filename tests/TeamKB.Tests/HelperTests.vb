@@ -99,4 +99,10 @@ Public Class HelperTests
         Assert.Equal("none", ReadSettingFromRegistry("SelectKBUI", "Width", "none"))
     End Sub
 
+    <Fact>
+    Public Sub ImageUrlsAreReadFromEachImgTagInTurn()
+        Assert.Equal("/sites/kb/siteassets/lists/a.png" & vbCrLf & "/sites/kb/siteassets/lists/b.png",
+                     GetAllImagesUrlsFromHTML("<p><img src='/sites/kb/SiteAssets/Lists/a.png'> and <img src=""/sites/kb/SiteAssets/Lists/b.png""></p>"))
+    End Sub
+
 End Class
