@@ -25,7 +25,7 @@ Public Module mDownloadFilesFromWWW
             webClient.DownloadFile(imageAddress, strOutputFile)
 
             ' Only error 5 is treated as a login failure and leads to a prompt; any other error
-            ' ends the loop after one attempt.
+            ' ends the loop after one attempt, returning False.
             If Err.Number = 5 Then 'Call failed due to the authentication)
                 'check if we are accessing outside the network but network is not available
                 If IsOutsideNetworkAvailable() = False Then
@@ -62,7 +62,8 @@ Public Module mDownloadFilesFromWWW
                         Continue Do
                     Else ' empty username, do nothing, avoid loop
                         ' Leaving here stops the dialog from reappearing endlessly when no user
-                        ' name is given.
+                        ' name is given; nothing was downloaded.
+                        DownloadFileFromWWW = False
                         Exit Do
                     End If
                 Else
@@ -75,6 +76,8 @@ Public Module mDownloadFilesFromWWW
                     ' settings object exists.
                     SaveCredential(imageAddress)
                 End If
+            Else
+                DownloadFileFromWWW = False
             End If
 
             Exit Do

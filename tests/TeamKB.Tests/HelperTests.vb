@@ -105,4 +105,24 @@ Public Class HelperTests
                      GetAllImagesUrlsFromHTML("<p><img src='/sites/kb/SiteAssets/Lists/a.png'> and <img src=""/sites/kb/SiteAssets/Lists/b.png""></p>"))
     End Sub
 
+    <Fact>
+    Public Sub DownloadWhoseLoginIsConfirmedWithoutAUserNameFails()
+        Dim d As New Dialogs()
+        d.On("login", Sub(f)
+                          CType(Dialogs.Item(f, "txtUserName"), Control).Text = ""
+                          Dialogs.Click(f, "cmdOK")
+                      End Sub)
+        d.Start()
+        Try
+            Using s As New Sandbox()
+                DeleteRootKey()
+                ' The server refuses the address, so the login is asked for.
+                Assert.False(DownloadFileFromWWW(s.SiteUrl & "/Lists/KB/Attachments/1/logo.png", Path.Combine(s.Home, "logo.png")))
+                Assert.Contains(d.Seen, Function(l) l.StartsWith("FORM login"))
+            End Using
+        Finally
+            d.Stop()
+        End Try
+    End Sub
+
 End Class
