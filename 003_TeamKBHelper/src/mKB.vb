@@ -25,13 +25,14 @@ Public Module mKB
 8:
         If ounCurrNameSpace IsNot Nothing Then
 9:
-            ' From here on, errors skip the failing statement instead of jumping to subError. A
-            ' bad or stale ID leaves objSticky as Nothing.
+            ' The lookup skips an error instead of jumping to subError: a bad or stale ID
+            ' leaves objSticky as Nothing.
             On Error Resume Next
 10:
             objSticky = ounCurrNameSpace.GetItemFromID(EntryID, StoreID)
 11:
             Err.Clear()
+            On Error GoTo subError
 12:
             If objSticky IsNot Nothing Then
 13:
@@ -45,6 +46,7 @@ Public Module mKB
                     ' page opens.
                     If strExportedID <> "" Then
 17:
+                        CreateKBToSharePoint = True
 18:
                         Dim lngKBCreated As Long
                         ' The ID is appended to a fixed digit prefix, so ID "12" gives 950012.
@@ -63,6 +65,9 @@ Public Module mKB
                             ' Only spaces are escaped; list name "Team KB" with ID 7 gives
                             ' ".../Lists/Team%20KB/DispForm.aspx?ID=7".
                             strSPLocation = Replace(strSPLocation, " ", "%20")
+                            ' As for the Client's NewForm page, a browser that cannot start is passed
+                            ' over: the item is published.
+                            On Error Resume Next
                             System.Diagnostics.Process.Start(strSPLocation)
                         End If
 20:
