@@ -78,7 +78,7 @@ Public Module mOutlookCode
                         If Err.Number <> 0 Then oudField.Value = ""
                     Case VariantType.String
                         oudField.Value = CStr(varValue)
-                    Case VariantType.Integer
+                    Case VariantType.Integer, VariantType.Long
                         If IsNumeric(varValue) Then
                             oudField.Value = varValue
                         Else
@@ -359,7 +359,8 @@ L1:
         varParent = oufFolder
         ' Walks up through Parent until a name equals a top-level folder name, and builds
         ' "\\Store1\Inbox\KB". This is the same form that funcFolderFromPath accepts. Matching is
-        ' by name only, so a nested folder named like a store ends the walk there.
+        ' by name only, so a nested folder named like a store ends the walk there. A folder whose
+        ' parent is no folder (a store root not among the top folders) ends it too.
         While Not blnFoundRoot
             varParent = varParent.Parent
             varRoot = varParent.Name
@@ -369,6 +370,7 @@ L1:
                     blnFoundRoot = True
                 End If
             Next
+            If Not TypeOf varParent.Parent Is Outlook.MAPIFolder Then blnFoundRoot = True
 
             If Not blnFoundRoot Then
                 strTemp = varRoot & "\" & strTemp

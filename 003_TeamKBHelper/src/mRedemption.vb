@@ -68,7 +68,7 @@ Public Module mRedemption
         If blnStart = True Then                 'set the time for the event
             strTime = "00:00:00"                '00:00 if begin
         Else
-            strTime = "11:59:00"                '11:59 if end
+            strTime = "23:59:59"                '23:59:59 if end
         End If
 
         ' Month and Day return 1 to 31 without padding, so single digits get a leading zero: month
@@ -337,7 +337,7 @@ L0:
                 Else
                     ' This filter lookup runs under On Error GoTo L0, so an error from Find ends
                     ' the whole search through L0.
-                    ocnItem = ofldContactsFolders.Items.Find("[Email1Address] ='" & strAddress & "'")
+                    ocnItem = ofldContactsFolders.Items.Find("[Email1Address] ='" & Replace(strAddress, "'", "''") & "'")
                 End If
             End If
             'builds the query for the find function for the SharePoint GAL
@@ -372,7 +372,7 @@ L0:
                     If Not ocnItem Is Nothing Then
                         Exit For
                     Else
-                        ocnItem = ofldContactsFolders.Items.Find("[Email1Address] ='" & strAddress & "'")
+                        ocnItem = ofldContactsFolders.Items.Find("[Email1Address] ='" & Replace(strAddress, "'", "''") & "'")
                     End If
                 Else
                     Exit For
@@ -480,8 +480,9 @@ Exit_Function:
 
     End Function
     ''' <summary>
-    ''' Collects the non-empty Email1 to Email3 addresses, each stored as both key and value. On an
-    ''' error the handler runs and the function returns Nothing, not a partial dictionary.
+    ''' Collects the non-empty Email1 to Email3 addresses, each stored as both key and value, an
+    ''' address repeated in a later field once. On an error the handler runs and the function
+    ''' returns Nothing, not a partial dictionary.
     ''' </summary>
     Public Function fncGetEmailsFromContact(ByVal objContact As Outlook.ContactItem) As Dictionary(Of String, String)
         Dim dictEmails As New Dictionary(Of String, String)
@@ -497,10 +498,10 @@ Exit_Function:
             dictEmails.Add(objSafeContact.Email1Address, objSafeContact.Email1Address)
         End If
         If objSafeContact.Email2Address <> "" Then
-            dictEmails.Add(objSafeContact.Email2Address, objSafeContact.Email2Address)
+            dictEmails(objSafeContact.Email2Address) = objSafeContact.Email2Address
         End If
         If objSafeContact.Email3Address <> "" Then
-            dictEmails.Add(objSafeContact.Email3Address, objSafeContact.Email3Address)
+            dictEmails(objSafeContact.Email3Address) = objSafeContact.Email3Address
         End If
 
         fncGetEmailsFromContact = dictEmails
@@ -515,6 +516,7 @@ L1:
     ''' <summary>
     ''' The item is wrapped before Redemption is checked. If Redemption cannot start, the item is
     ''' shown to the user instead of being sent. ClickSendReceiveButtonInOutlook runs in both cases.
+    ''' Returns True only when the send went through.
     ''' </summary>
     Public Function SendEmailDirectly(ByRef ouiCurrItem As Object) As Boolean
         'this is a thin wrapper for the direct Redemption call.  This works no different than the sendautoemail function as this is also tied to Outlook, however,
@@ -532,6 +534,8 @@ L1:
                 .AuthKey = REDEMPTIONKEY
                 .Send()
             End With
+            ' funcStartRedemption clears Err, so only a failure of the wrapper or the send counts.
+            SendEmailDirectly = (Err.Number = 0)
             objSafeMailItem = Nothing
 
             ' DeliverNow pushes the queued message out without waiting for the next send/receive

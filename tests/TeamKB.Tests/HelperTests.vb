@@ -125,4 +125,20 @@ Public Class HelperTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MailItemKeepsALongUserPropertyAndReportsItsDirectSend()
+        subGetOutlook()
+        Dim mail As Object = oua.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem)
+        mail.To = "Help Desk <help@example.com>"
+        subSetUserDefinedFieldValue(mail, "KBID", 95004L, VariantType.Long)
+        Assert.Equal(95004L, mail.UserProperties.Find("KBID").Value)
+        Assert.True(SendEmailDirectly(mail))
+    End Sub
+
+    <Fact>
+    Public Sub RedemptionDateEndsTheDayAtItsLastSecond()
+        Assert.Equal("2024-03-07 00:00:00", GetRedemptionFriendlyDate(#3/7/2024 3:00:00 PM#, True))
+        Assert.Equal("2024-03-07 23:59:59", GetRedemptionFriendlyDate(#3/7/2024 3:00:00 PM#, False))
+    End Sub
+
 End Class
