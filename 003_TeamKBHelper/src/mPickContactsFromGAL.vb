@@ -174,8 +174,8 @@ errorhandler:
     End Function
 
     ''' <summary>
-    ''' Returns an empty cContact for a Nothing entry or an unresolved contact. Returns Nothing only
-    ''' if an error reaches errorhandler.
+    ''' Returns an empty cContact for a Nothing entry, and one with the entry's own name and address
+    ''' for an unresolved contact. Returns Nothing only if an error reaches errorhandler.
     ''' </summary>
     Private Function GetContactInfoFromGALUser(ByVal objAddressEntry As Object) As cContact
         On Error GoTo errorhandler
@@ -217,6 +217,9 @@ errorhandler:
                         .ContactNumber = objOutlookContact.MobileTelephoneNumber
                         .Company = objOutlookContact.CompanyName
                     End With
+                Else
+                    objContact.FullName = objAddressEntry.Name
+                    objContact.Email = objAddressEntry.Address
                 End If
             End If
         End If
