@@ -20,7 +20,9 @@ Public Class HTMLEditor
     End Sub
 
     Private Sub ieeEditor_DocumentCompleted(ByVal sender As Object, ByVal e As WebBrowserDocumentCompletedEventArgs) Handles ieeEditor.DocumentCompleted
-        ieeEditor.ActiveXInstance.document.designmode = "On"
+        ' Swallowed as in the constructor; set only once, since switching it on can load the document again.
+        On Error Resume Next
+        If ieeEditor.ActiveXInstance.document.designmode <> "On" Then ieeEditor.ActiveXInstance.document.designmode = "On"
     End Sub
 
     ''' <summary>
