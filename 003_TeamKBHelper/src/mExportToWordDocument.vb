@@ -155,20 +155,22 @@ Public Module mExportToWordDocument
                                 MsgBox("You need to have Microsoft Word 2007/2010 installed to support PDF/XPS format!", MsgBoxStyle.OkCancel + MsgBoxStyle.Information, "Team KnowledgeBase Helper")
                             End If
 
+                            strTempSaveFile = ""
                             Exit While
                         ElseIf Err.Number = 9105 Then
                             Err.Clear()
                             Dim strDirectory As String
                             Dim strFileName As String
                             ' Truncates the base name to 8 characters, e.g. "QuarterlyReport"
-                            ' becomes "Quarterl", and retries. An empty name ends the loop.
+                            ' becomes "Quarterl", and retries. A name no longer than that (or empty)
+                            ' ends the loop.
                             strDirectory = fncGetFolderPath(strOutputFile)
                             strFileName = fncGetFileName(strOutputFile)
                             If Len(strFileName) > 8 Then
                                 strFileName = Left$(strFileName, 8)
                             End If
 
-                            If strFileName <> "" Then
+                            If strFileName <> fncGetFileName(strOutputFile) Then
                                 strOutputFile = fncClearEndSlash(strDirectory) & "\" & strFileName
                             Else
                                 Exit While
@@ -181,6 +183,7 @@ Public Module mExportToWordDocument
                             Exit While
                         ElseIf Err.Number <> 0 Then
                             If Not My.Computer.FileSystem.FileExists(strTempSaveFile) Then
+                                strTempSaveFile = ""
                                 GoTo CatchException
                             Else
                                 Err.Clear()
