@@ -100,6 +100,19 @@ Public Class HelperTests
     End Sub
 
     <Fact>
+    Public Sub OutlookFieldListIsWrittenAsFromStringReadsItBack()
+        Dim fields As New cOutlookFields
+        fields.LoadKBFields()
+        fields.dicList("Subject").SharePointField = "Title"
+        Dim copy As New cOutlookFields
+        Dim d As New Dialogs()   ' closes an error report, should one show
+        d.Start()
+        copy.FromString(fields.ToStringValues())
+        d.Stop()
+        Assert.Equal({"ProblemCategory Choice ", "ProblemType Choice ", "Subject Text Title", "HTMLBody Note "}, copy.dicList.Values.Select(Function(f) f.FieldName & " " & f.FieldType & " " & f.SharePointField))
+    End Sub
+
+    <Fact>
     Public Sub ImageUrlsAreReadFromEachImgTagInTurn()
         Assert.Equal("/sites/kb/siteassets/lists/a.png" & vbCrLf & "/sites/kb/siteassets/lists/b.png",
                      GetAllImagesUrlsFromHTML("<p><img src='/sites/kb/SiteAssets/Lists/a.png'> and <img src=""/sites/kb/SiteAssets/Lists/b.png""></p>"))
