@@ -18,7 +18,6 @@ Public Module mDownloadFilesFromWWW
         End If
 
         Do
-            DownloadFileFromWWW = True
             ' This replaces the EH handler for the rest of the function, so DownloadFile errors
             ' are read from Err here rather than jumping to EH.
             On Error Resume Next
@@ -63,7 +62,6 @@ Public Module mDownloadFilesFromWWW
                     Else ' empty username, do nothing, avoid loop
                         ' Leaving here stops the dialog from reappearing endlessly when no user
                         ' name is given; nothing was downloaded.
-                        DownloadFileFromWWW = False
                         Exit Do
                     End If
                 Else
@@ -71,13 +69,13 @@ Public Module mDownloadFilesFromWWW
                     Exit Do
                 End If
             ElseIf Err.Number = 0 Then
+                ' True only here, where the file was downloaded.
+                DownloadFileFromWWW = True
                 If Not objMySettings Is Nothing Then
                     ' Credentials are saved only after a download succeeds and only when the
                     ' settings object exists.
                     SaveCredential(imageAddress)
                 End If
-            Else
-                DownloadFileFromWWW = False
             End If
 
             Exit Do
