@@ -69,14 +69,14 @@ Error_Handler:
         Dim vaFields As Object
         Dim FieldList As Object
         Dim c As Object
-        Dim ot1 As cOutlookField
+        Dim objField As cOutlookField
         ' Records are separated by ":" and parts by ";", as name;type;SharePoint field. Name and
         ' SharePoint field are decoded, the type is kept as written.
         vaFields = Split(StringToParse, ":")
         For Each c In vaFields
             FieldList = Split(c, ";")
-            ot1 = New cOutlookField
-            With ot1
+            objField = New cOutlookField
+            With objField
                 .FieldName = (DecodeValue(FieldList(0)))
                 ' A record may stop after its name; the missing type or SharePoint field is
                 ' skipped and the record is still added with those left empty.
@@ -86,42 +86,42 @@ Error_Handler:
                 Err.Clear()
             End With
             'Checks if dictionary has that attribute. If no, adds the attribute to dictionary
-            If Not dicList.ContainsKey(ot1.FieldName) Then
-                dicList.Add(ot1.FieldName, ot1)
+            If Not dicList.ContainsKey(objField.FieldName) Then
+                dicList.Add(objField.FieldName, objField)
             End If
         Next c
-        ot1 = Nothing
+        objField = Nothing
         Exit Sub
 Error_Handler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, mcSubName)
         Exit Sub
     End Sub
     Public Function ToStringValues() As String
-        Dim i As cOutlookField
-        Dim x As String
+        Dim objField As cOutlookField
+        Dim strRecord As String
         Dim returnvalue As String = ""
         On Error GoTo Error_Handler
         If dicList.Count > 0 Then
-            For Each i In dicList.Values
-                If Not i Is Nothing Then
-                    With i
-                        x = EncodeValue(.FieldName) & ";"
+            For Each objField In dicList.Values
+                If Not objField Is Nothing Then
+                    With objField
+                        strRecord = EncodeValue(.FieldName) & ";"
                         ' Name, type and SharePoint field, as FromString reads them back; the type
                         ' is written as it is, such as "Choice".
-                        x = x & .FieldType & ";" & EncodeValue(.SharePointField)
+                        strRecord = strRecord & .FieldType & ";" & EncodeValue(.SharePointField)
                     End With
                     ' Records are joined with ":", e.g. two fields of type Text give
                     ' "encA;Text;encX:encB;Text;encY".
                     If returnvalue <> "" Then
-                        returnvalue = returnvalue & ":" & x
+                        returnvalue = returnvalue & ":" & strRecord
                     Else
-                        returnvalue = x
+                        returnvalue = strRecord
                     End If
                 End If
-            Next i
+            Next objField
         End If
         ToStringValues = returnvalue
-        i = Nothing
+        objField = Nothing
         Exit Function
 Error_Handler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cOutlookFields.ToString")
@@ -196,16 +196,16 @@ Error_Handler:
     Public Sub SetValue(ByVal TemplateDisplayName As String, ByVal Value As String)
         Const mcSubName As String = "MessageTemplates.SetValue"
         On Error GoTo Error_Handler
-        Dim psn As String
-        psn = ConvertDisplayNameToDBName(TemplateDisplayName)
+        Dim strDBName As String
+        strDBName = ConvertDisplayNameToDBName(TemplateDisplayName)
         Dim pMessage As New TeamKBHelper.cMessageTemplate
-        pMessage.NotificationName = psn
+        pMessage.NotificationName = strDBName
         pMessage.NotificationValue = Value
         'Checks if dictionary has that attribute. If yes, updates the existing value
-        If Me.dicList.ContainsKey(psn) Then
-            dicList(psn).NotificationValue = Value
+        If Me.dicList.ContainsKey(strDBName) Then
+            dicList(strDBName).NotificationValue = Value
         Else
-            dicList.Add(psn, pMessage)
+            dicList.Add(strDBName, pMessage)
         End If
         pMessage = Nothing
         Exit Sub
@@ -298,11 +298,11 @@ Public Class cNameValuePair
     Public FieldName As String
     Public FieldValue As String
     Public CID As String
-    Public Sub FromString(ByVal strCot As String)
+    Public Sub FromString(ByVal strRecord As String)
         Dim Arr As Object
         ' The input needs at least one ";" or reading Arr(1) fails, and there is no handler here.
         ' Parts after the second are ignored and CID is not set.
-        Arr = Split(strCot, ";")
+        Arr = Split(strRecord, ";")
         FieldName = Arr(0)
         FieldValue = Arr(1)
     End Sub
