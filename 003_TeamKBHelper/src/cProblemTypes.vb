@@ -5,7 +5,7 @@ Public Class cProblemTypes
     End Sub
     Public Sub FromString(StringToParse As String)
 
-        Dim i As cProblemType
+        Dim objProblemType As cProblemType
         Dim Attributes
         Dim varItem
 
@@ -18,15 +18,15 @@ Public Class cProblemTypes
         varItem = Split(StringToParse, ":")
         For Each itm In varItem
             Attributes = Split(itm, ";")
-            i = New cProblemType
-            With i
+            objProblemType = New cProblemType
+            With objProblemType
                 .ProblemType = DecodeValue(Trim(Attributes(0)))
                 .ProblemCategory = DecodeValue(Trim(Attributes(1)))
             End With
             ' The key is type followed by category, so a repeated pair keeps the first one loaded.
             ' An entry whose category cannot be read (no ";", or empty text) is not added.
-            If Err.Number = 0 And Not dicList.ContainsKey(i.ProblemType & i.ProblemCategory) Then
-                dicList.Add(i.ProblemType & i.ProblemCategory, i)
+            If Err.Number = 0 And Not dicList.ContainsKey(objProblemType.ProblemType & objProblemType.ProblemCategory) Then
+                dicList.Add(objProblemType.ProblemType & objProblemType.ProblemCategory, objProblemType)
             End If
             Err.Clear()
         Next
@@ -37,16 +37,16 @@ Public Class cProblemTypes
     ''' Builds the text FromString reads, for example "A;X:B;Y" for two entries.
     ''' </summary>
     Public Function ToStringText() As String
-        Dim i As cProblemType
+        Dim objProblemType As cProblemType
         Dim strData As String
         Dim strReturn As String = ""
 
         On Error GoTo ErrorHandler
 
         If dicList.Count > 0 Then
-            For Each i In dicList.Values
-                If Not i Is Nothing Then
-                    With i
+            For Each objProblemType In dicList.Values
+                If Not objProblemType Is Nothing Then
+                    With objProblemType
                         strData = EncodeValue(Trim(.ProblemType)) & ";"
                         strData = strData & EncodeValue(Trim(.ProblemCategory))
                     End With
@@ -62,13 +62,13 @@ Public Class cProblemTypes
 
         ToStringText = strReturn
 
-        i = Nothing
+        objProblemType = Nothing
         Exit Function
 ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Problems.ToString")
     End Function
     Public Function ToSingleArray()
-        Dim i As cProblemType
+        Dim objProblemType As cProblemType
         Dim intRowCounter As Integer
         Dim varReturn As Object
         Dim strProblemType As String
@@ -81,9 +81,9 @@ ErrorHandler:
         ' give three rows, the last left empty.
         ReDim varReturn(dicList.Count - 1, 0)
 
-        For Each i In dicList.Values
-            If Not i Is Nothing Then
-                strProblemType = Trim(i.ProblemType)
+        For Each objProblemType In dicList.Values
+            If Not objProblemType Is Nothing Then
+                strProblemType = Trim(objProblemType.ProblemType)
 
                 If Not tmpDic.ContainsKey(strProblemType) Then
                     tmpDic.Add(strProblemType, strProblemType)
@@ -95,7 +95,7 @@ ErrorHandler:
 
         ToSingleArray = varReturn
 
-        i = Nothing
+        objProblemType = Nothing
         Exit Function
 ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Problems.ToSingleArray")
@@ -104,24 +104,24 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim i As cProblemType
+        Dim objProblemType As cProblemType
         Dim intRowCounter As Integer
         Dim varReturn As Object
 
         ' Rows follow the dictionary's order. Entries that are Nothing leave trailing rows empty.
         ReDim varReturn(dicList.Count - 1, 1)
 
-        For Each i In dicList.Values
-            If Not i Is Nothing Then
-                varReturn(intRowCounter, 0) = Trim(i.ProblemType)
-                varReturn(intRowCounter, 1) = Trim(i.ProblemCategory)
+        For Each objProblemType In dicList.Values
+            If Not objProblemType Is Nothing Then
+                varReturn(intRowCounter, 0) = Trim(objProblemType.ProblemType)
+                varReturn(intRowCounter, 1) = Trim(objProblemType.ProblemCategory)
                 intRowCounter += 1
             End If
         Next
 
         ToArray = varReturn
 
-        i = Nothing
+        objProblemType = Nothing
         Exit Function
 ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Problems.GetArray")
@@ -133,7 +133,7 @@ ErrorHandler:
     Public Sub FromArray(varArray As Object)
         On Error GoTo ErrorHandler
 
-        Dim i As cProblemType
+        Dim objProblemType As cProblemType
         Dim intRowCounter As Integer
         Dim strProblemType, strProblemCategory As String
 
@@ -143,17 +143,17 @@ ErrorHandler:
             ' Only the type must be present here; the category may be empty.
             If Not strProblemType = "" Then
                 If Not dicList.ContainsKey(strProblemType & strProblemCategory) Then
-                    i = New cProblemType
-                    With i
+                    objProblemType = New cProblemType
+                    With objProblemType
                         .ProblemType = strProblemType
                         .ProblemCategory = strProblemCategory
                     End With
-                    dicList.Add(strProblemType & strProblemCategory, i)
+                    dicList.Add(strProblemType & strProblemCategory, objProblemType)
                 End If
             End If
         Next
 
-        i = Nothing
+        objProblemType = Nothing
         Exit Sub
 ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Problems.SetArray")
@@ -162,7 +162,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim strData As String
-        Dim i As cProblemType
+        Dim objProblemType As cProblemType
         Dim varData As Object
 
         ' Unlike FromArray, this replaces the whole list.
@@ -171,22 +171,22 @@ ErrorHandler:
         ' at 1.
         For intRowCounter As Long = 1 To fps.DataRowCnt + 1
             varData = Nothing
-            i = New cProblemType
+            objProblemType = New cProblemType
             fps.GetText(1, intRowCounter, varData)
-            With i
+            With objProblemType
                 .ProblemType = Trim(fncNZ(varData, VariantType.String))
             End With
             varData = Nothing
             fps.GetText(2, intRowCounter, varData)
-            With i
+            With objProblemType
                 .ProblemCategory = Trim(fncNZ(varData, VariantType.String))
             End With
             ' Both fields must be present, or the row is skipped.
-            If Not i.ProblemCategory = "" And Not i.ProblemType = "" Then
+            If Not objProblemType.ProblemCategory = "" And Not objProblemType.ProblemType = "" Then
 
-                strData = i.ProblemType & i.ProblemCategory
+                strData = objProblemType.ProblemType & objProblemType.ProblemCategory
                 If Not dicList.ContainsKey(strData) Then
-                    dicList.Add(strData, i)
+                    dicList.Add(strData, objProblemType)
                 End If
             End If
         Next
@@ -199,7 +199,7 @@ ErrorHandler:
     ''' Gives each type once, in first-seen order, joined by strSeparator. Categories are left out.
     ''' </summary>
     Public Function ToString2(Optional strSeparator As String = vbCrLf) As String
-        Dim i As cProblemType
+        Dim objProblemType As cProblemType
         Dim IncludedTypes As cSingleList
         Dim varReturn As Object
         Dim strReturn As String = ""
@@ -215,9 +215,9 @@ ErrorHandler:
             ReDim varReturn(0)
         End If
 
-        For Each i In dicList.Values
-            If Not i Is Nothing Then
-                With i
+        For Each objProblemType In dicList.Values
+            If Not objProblemType Is Nothing Then
+                With objProblemType
                     strType = .ProblemType
                 End With
                 If Not IncludedTypes.dicList.ContainsKey(strType) Then
@@ -234,7 +234,7 @@ ErrorHandler:
 
         ToString2 = strReturn
 
-        i = Nothing
+        objProblemType = Nothing
         IncludedTypes = Nothing
 
         Exit Function
