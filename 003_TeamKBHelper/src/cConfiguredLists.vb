@@ -174,7 +174,7 @@ L0:
     Public Function GetValue(PropName As String, Optional intDataType As VariantType = vbString) As Object
         Dim objItem As cGeneralSetting
         Dim objResult As Object
-        Dim strEmptyDate As Date
+        Dim dtEmptyDate As Date
 
         On Error GoTo L0
 
@@ -225,7 +225,7 @@ L0:
             ' unassigned Date value. Any type not listed returns Nothing.
             Select Case intDataType
                 Case VariantType.Date
-                    objResult = strEmptyDate
+                    objResult = dtEmptyDate
                 Case VariantType.String
                     objResult = ""
                 Case VariantType.Boolean
