@@ -72,12 +72,12 @@ Public Module mPickContactsFromGAL
     ''' when nothing was picked or an error occurred.
     ''' </summary>
     Public Function GetUsersFromGAL(Optional ByVal blnSingleContact As Boolean = True)
-        Dim oAddressEntry As Object
+        Dim objMemberEntry As Object
         Dim objAddressEntries As Object
         Dim i As Integer
         Dim j As Integer
         Dim objAddressEntry As Object
-        Dim objAddressEntry2 As Object
+        Dim objListMembers As Object
         Dim objContact As cContact = Nothing
         Dim objContacts As cContacts = Nothing
 
@@ -119,16 +119,16 @@ Public Module mPickContactsFromGAL
                             ' Members are expanded one level only. A nested list is passed to
                             ' GetContactInfoFromGALUser as one entry.
                             If objAddressEntry.Type = "MAPIPDL" Then
-                                objAddressEntry2 = objAddressEntry.Members
-                                If objAddressEntry2 IsNot Nothing Then
-                                    If objAddressEntry2.Count > 0 Then
-                                        For j = 1 To objAddressEntry2.Count
+                                objListMembers = objAddressEntry.Members
+                                If objListMembers IsNot Nothing Then
+                                    If objListMembers.Count > 0 Then
+                                        For j = 1 To objListMembers.Count
                                             On Error Resume Next
-                                            oAddressEntry = objAddressEntry2.Item(j)
+                                            objMemberEntry = objListMembers.Item(j)
                                             Err.Clear()
-                                            If oAddressEntry IsNot Nothing Then
+                                            If objMemberEntry IsNot Nothing Then
                                                 On Error Resume Next
-                                                objContact = GetContactInfoFromGALUser(oAddressEntry)
+                                                objContact = GetContactInfoFromGALUser(objMemberEntry)
                                                 Err.Clear()
                                                 If objContact IsNot Nothing Then
                                                     If objContacts.dicList.ContainsKey(objContact.FullName) = False Then
@@ -163,8 +163,8 @@ Public Module mPickContactsFromGAL
 cleanup:
         objAddressEntries = Nothing
         objAddressEntry = Nothing
-        objAddressEntry2 = Nothing
-        oAddressEntry = Nothing
+        objListMembers = Nothing
+        objMemberEntry = Nothing
         subShutdownRedemption()
         Err.Clear()
         Exit Function
@@ -180,7 +180,7 @@ errorhandler:
     Private Function GetContactInfoFromGALUser(ByVal objAddressEntry As Object) As cContact
         On Error GoTo errorhandler
         Dim objContact As New cContact()
-        Dim objExchangeUser As Object
+        Dim objSafeContact As Object
         Dim objOutlookContact As Microsoft.Office.Interop.Outlook.ContactItem
 
         ' This replaces the handler set above, so one field failing to read leaves only that field
@@ -199,20 +199,20 @@ errorhandler:
             Else
                 objOutlookContact = fncGetContact(objAddressEntry)
                 If Not objOutlookContact Is Nothing Then
-                    objExchangeUser = fncCreateObject("AMTLib.AMTContactItem")
-                    objExchangeUser.AuthKey = "YOUR_AUTH_KEY"
+                    objSafeContact = fncCreateObject("AMTLib.AMTContactItem")
+                    objSafeContact.AuthKey = "YOUR_AUTH_KEY"
                     funcStartRedemption()
                     On Error Resume Next
                     ' On failure the error is cleared and the other fields still come from the
                     ' Outlook contact.
-                    objExchangeUser.Item = objRedemption.GetItemFromID(objOutlookContact.EntryID, objOutlookContact.Parent.StoreID)
+                    objSafeContact.Item = objRedemption.GetItemFromID(objOutlookContact.EntryID, objOutlookContact.Parent.StoreID)
                     Err.Clear()
-                    objExchangeUser.AuthKey = "YOUR_AUTH_KEY"
+                    objSafeContact.AuthKey = "YOUR_AUTH_KEY"
                     ' From here on, a read error skips the assignment below and the function
                     ' returns Nothing.
                     On Error GoTo errorhandler
                     With objContact
-                        .Email = objExchangeUser.Email1Address
+                        .Email = objSafeContact.Email1Address
                         .FullName = objOutlookContact.FullName
                         .ContactNumber = objOutlookContact.MobileTelephoneNumber
                         .Company = objOutlookContact.CompanyName
@@ -227,7 +227,7 @@ errorhandler:
         Err.Clear()
 cleanup:
         objAddressEntry = Nothing
-        objExchangeUser = Nothing
+        objSafeContact = Nothing
         objOutlookContact = Nothing
         Exit Function
 errorhandler:
