@@ -248,7 +248,7 @@ L0:
         'use Redemption to safely return the email address of the sender
         Dim objSafeItem As Object
         Dim objSafeSender As Object
-        Dim strSenderName As String
+        Dim strSenderEmail As String
 
         On Error Resume Next
 
@@ -259,13 +259,13 @@ L0:
             objSafeSender = objSafeItem.Sender
 
             On Error Resume Next
-            strSenderName = objSafeSender.SMTPAddress
-            If Err.Number <> 0 Or strSenderName = "" Then
-                strSenderName = objSafeSender.Address
+            strSenderEmail = objSafeSender.SMTPAddress
+            If Err.Number <> 0 Or strSenderEmail = "" Then
+                strSenderEmail = objSafeSender.Address
                 Err.Clear()
             End If
 
-            fncGetSenderEmail = strSenderName
+            fncGetSenderEmail = strSenderEmail
         End If
 
         objSafeItem = Nothing
