@@ -114,11 +114,11 @@ Module mListViewFunctions
                 'decending
                 If IsNumeric(string_x) And IsNumeric(string_y) Then
                     ' Descending swaps the operands instead of negating the result.
-                    Dim dbl_x As Double = CDbl(string_y)
-                    Return dbl_x.CompareTo(CDbl(string_x))
+                    Dim dbl_y As Double = CDbl(string_y)
+                    Return dbl_y.CompareTo(CDbl(string_x))
                 ElseIf IsDate(string_x) And IsDate(string_y) Then
-                    Dim date_x As DateTime = DateTime.Parse(string_y)
-                    Return date_x.CompareTo(DateTime.Parse(string_x))
+                    Dim date_y As DateTime = DateTime.Parse(string_y)
+                    Return date_y.CompareTo(DateTime.Parse(string_x))
                 Else
                     Return String.Compare(string_y, string_x)
                 End If
