@@ -174,7 +174,7 @@ L1:
                 Case VariantType.Integer
                     If IsNumeric(varDefaultValue) Then
                         If CInt(varDefaultValue) = 0 Then
-                            varTemp = CInt(0)
+                            varTemp = 0
                         Else
                             varTemp = CInt(varDefaultValue)
                         End If
@@ -410,10 +410,10 @@ L0:
         Dim intCountr As Integer
 
         On Error GoTo L1
-        If Trim(CStr(strPath)) <> "" Then
+        If Trim(strPath) <> "" Then
             ' A path such as "\\Store1\Inbox\KB" splits into "", "", "Store1", "Inbox", "KB". That
             ' is why the store is element 2 and the walk starts at element 3.
-            varFolders = Split(CStr(strPath), "\")
+            varFolders = Split(strPath, "\")
             ' Any backslash makes this a folder path, so such a path must begin with "\\".
             ' "Store1\Inbox" has only elements 0 and 1, so element 2 raises and the result is
             ' Nothing.
@@ -458,7 +458,7 @@ L1:
         'Get the Mailbox Name
         Call subGetMailbox()
 
-        If CStr(strUserName) = "" Then
+        If strUserName = "" Then
             'Try Alternative route
             Call subGetADUserProps()
         End If
