@@ -151,8 +151,8 @@ L0:
         strListName = strOriginalListName
 
         If objSharePoint.ServerPath <> "" Then
-            ' The box now holds only the site part, which the registry save and the match at 523
-            ' rely on.
+            ' The box now holds only the site part, which the registry save and the auto-select match
+            ' further down rely on.
             txtSiteURL.Text = strOriginalSiteURL
 
             If objSharePoint.ConnectWebs(False) = True Then
@@ -364,16 +364,16 @@ L0:
     ''' On a site node, manager mode picks that site's TeamKBSettings list with an empty GUID.
     ''' Otherwise the selection is cleared, so Confirm will warn.
     ''' </summary>
-    Private Sub NodeClick(ByVal e As TreeNode)
+    Private Sub NodeClick(ByVal tnNode As TreeNode)
         On Error Resume Next
 
         Dim strParentURL As String
 
         strParentURL = ""
 
-        If Microsoft.VisualBasic.Left(e.Tag, 1) <> "{" Then
+        If Microsoft.VisualBasic.Left(tnNode.Tag, 1) <> "{" Then
             If blnManagerMode Then
-                SelectedSiteURL = e.Tag
+                SelectedSiteURL = tnNode.Tag
                 SelectedListName = "TeamKBSettings"
                 SelectedListGUID = ""
             Else
@@ -381,10 +381,10 @@ L0:
                 SelectedSiteURL = ""
                 SelectedListGUID = ""
             End If
-            e.SelectedImageKey = "site"
+            tnNode.SelectedImageKey = "site"
         Else
-            SelectedListName = e.Text
-            strParentURL = e.Parent.Tag
+            SelectedListName = tnNode.Text
+            strParentURL = tnNode.Parent.Tag
             '//
             '// If no parent URL is available, means we selected the root
             '//
@@ -392,8 +392,8 @@ L0:
                 SelectedSiteURL = strParentURL
             End If
 
-            SelectedListGUID = e.Tag
-            e.SelectedImageKey = "selected"
+            SelectedListGUID = tnNode.Tag
+            tnNode.SelectedImageKey = "selected"
         End If
 
         Err.Clear()
@@ -532,7 +532,7 @@ L0:
                         If strURLs = "" Then
                             strURLs = LCase(CStr(token))
                         Else
-                            strURLs = strURLs & Chr(13) & Chr(10) & LCase(CStr(token))
+                            strURLs = strURLs & vbCrLf & LCase(CStr(token))
                         End If
                         intCounter += 1
                     End If
@@ -542,7 +542,7 @@ L0:
             If strURLs = "" Then
                 strURLs = LCase(strURL)
             Else
-                strURLs = LCase(strURL) & Chr(13) & Chr(10) & strURLs
+                strURLs = LCase(strURL) & vbCrLf & strURLs
             End If
 
             On Error Resume Next
