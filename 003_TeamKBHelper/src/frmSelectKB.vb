@@ -516,25 +516,25 @@ ErrorHandler:
         intSelectedFormatEmbed = 4
         If intSelectedFormatEmbed = 2 Then frameAttachmentNaming.Visible = False
     End Sub
-    Private Sub NodeClick(ByVal e As TreeNode)
+    Private Sub NodeClick(ByVal tnNode As TreeNode)
         On Error GoTo ErrorHandler
         Dim strSelectedName As String = ""
         Dim strValueText As String
 
         ' List, category and type nodes carry their kind in Tag. Article nodes carry their dicList key,
         ' which is used for the lookup below.
-        If e.Tag = "list" Then
+        If tnNode.Tag = "list" Then
             SelectedID = ""
-            e.SelectedImageKey = "list"
-        ElseIf e.Tag = "category" Then
+            tnNode.SelectedImageKey = "list"
+        ElseIf tnNode.Tag = "category" Then
             SelectedID = ""
-            e.SelectedImageKey = "category"
-        ElseIf e.Tag = "type" Then
+            tnNode.SelectedImageKey = "category"
+        ElseIf tnNode.Tag = "type" Then
             SelectedID = ""
-            e.SelectedImageKey = "type"
+            tnNode.SelectedImageKey = "type"
         Else
-            SelectedID = CStr(e.Tag)
-            e.SelectedImageKey = "kb"
+            SelectedID = CStr(tnNode.Tag)
+            tnNode.SelectedImageKey = "kb"
             objKB = dicList.Item(SelectedID)
         End If
         Exit Sub
