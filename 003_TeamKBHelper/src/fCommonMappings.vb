@@ -1010,26 +1010,26 @@ ErrHandler:
     End Sub
 
     Private Function GetOutlookDataTypeFromCustomField(strType As String) As Integer
-        Dim strOutlookDataType As Long
+        Dim lngOutlookDataType As Long
 
         'Return the Outlook property type
         Select Case strType
             Case "Currency"
-                strOutlookDataType = 14
+                lngOutlookDataType = 14
             Case "Date/Time"
-                strOutlookDataType = 5
+                lngOutlookDataType = 5
             Case "Numeric"
-                strOutlookDataType = 3
+                lngOutlookDataType = 3
             Case "Text"
-                strOutlookDataType = 1
+                lngOutlookDataType = 1
             Case "Yes/No"
-                strOutlookDataType = 6
+                lngOutlookDataType = 6
             Case "Note"
-                strOutlookDataType = 1000000
+                lngOutlookDataType = 1000000
             ' An unknown type name returns 0.
             Case Else
         End Select
 
-        GetOutlookDataTypeFromCustomField = strOutlookDataType
+        GetOutlookDataTypeFromCustomField = lngOutlookDataType
     End Function
 End Class
