@@ -577,7 +577,7 @@ L1:
                 objSafeItem = fncCreateObject("ELREVANLib.ELREVANMailItem")
             ElseIf InStr(strMessageType, "IPM.POST") > 0 Then
                 objSafeItem = fncCreateObject("ELREVANLib.ELREVANPostItem")
-            ElseIf InStr(strMessageType, "IPM.APPOINTMENT") > 0 Or InStr(strMessageType, "IPM.OLE.CLASS.{00061055-0000-0000-C000-000000000046}") > 0 Then
+            ElseIf InStr(strMessageType, "IPM.APPOINTMENT") > 0 Or InStr(strMessageType, RECURRINGINST) > 0 Then
                 objSafeItem = fncCreateObject("ELREVANLib.ELREVANAppointmentItem")
             ElseIf InStr(strMessageType, "IPM.MEETING") > 0 Then
                 objSafeItem = fncCreateObject("ELREVANLib.ELREVANMeetingItem")
