@@ -120,14 +120,9 @@ handleerror:
     Public Function GetCommonConfigureListFromKey(ByVal strKey As String) As cConfiguredList
         On Error GoTo handleerror
 
-        Dim objKb As cConfiguredList = Nothing
-
         ' Before ReadGeneralSettings the list object is Nothing, and the error handler then leaves
         ' the result as Nothing.
-        objKb = GetConfigureObjectFromDictionary(strKey, objConfiguredListsKB)
-
-
-        GetCommonConfigureListFromKey = objKb
+        GetCommonConfigureListFromKey = GetConfigureObjectFromDictionary(strKey, objConfiguredListsKB)
         Exit Function
 handleerror:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "ClientSettings.GetCommonConfigureListFromKey")
