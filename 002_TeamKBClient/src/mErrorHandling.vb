@@ -65,13 +65,13 @@ L1:
     ''' saved and displayed for the user to send, not sent automatically.
     ''' </summary>
     Public Sub subOpenEmail(ByVal strToSend As String)
-1:      Dim sna As Object ' Outlook.MailItem
+1:      Dim objNewMail As Object ' Outlook.MailItem
 2:      On Error Resume Next
 3:      TeamKBHelper.subGetOutlook(Outlook.OlDefaultFolders.olFolderInbox)
 
 4:      If oua IsNot Nothing Then
-5:          sna = oua.CreateItem(Outlook.OlItemType.olMailItem)
-6:          With sna
+5:          objNewMail = oua.CreateItem(Outlook.OlItemType.olMailItem)
+6:          With objNewMail
 7:              .To = "errors@helpdesk.example"
 8:              .Subject = "Exception: Team KnowledgeBase Helper " & fncAppVersion()
 9:              .Body = strToSend
@@ -79,11 +79,11 @@ L1:
 11:             .Save()
 12:             .Display()
 14:         End With
-15:         sna = Nothing
+15:         objNewMail = Nothing
 16:         If Err.Number <> 0 Then
 17:             MsgBox("Failed to send error email using Outlook", vbCritical, "Team KnowledgeBase Helper")
 18:         End If
 19:     End If
-20:     sna = Nothing
+20:     objNewMail = Nothing
     End Sub
 End Module
