@@ -9,15 +9,11 @@ Public Module mErrorHandling
     Public strErrorMessage As String
 
     Public Function fileVersionLong() As Long
-        Dim verString As String
-        verString = Replace(Application.ProductVersion, ".", "")
-        fileVersionLong = CLng(verString)
+        fileVersionLong = CLng(Replace(Application.ProductVersion, ".", ""))
     End Function
 
     Public Function fncAppVersion() As String
-        Dim strVersion As String
-        strVersion = Application.ProductVersion
-        fncAppVersion = strVersion
+        fncAppVersion = Application.ProductVersion
     End Function
 
     ''' <summary>
