@@ -27,11 +27,11 @@ Public Module mMain
     Sub Main()
 1:      On Error GoTo err_Main
 2:      Dim arrParams As Object
-3:      Dim sSender As String
+3:      Dim strEntryID As String
 4:      Dim strMode As String = ""
 5:      Dim blnClientSide As Boolean = False
 6:      Dim iID As Integer
-7:      Dim strCode As String
+7:      Dim strNewFormURL As String
 8:      Dim strConfigureListKey As String = ""
 9:      Dim strReportText As String
 11:     Dim intSelectedFormatEmbed As Integer = 0
@@ -79,7 +79,7 @@ Public Module mMain
                 ' Under Resume Next a missing field leaves its variable unset instead of stopping;
                 ' the empty-value checks below decide what runs. The third field is passed on as
                 ' the item's EntryID.
-                sSender = CStr(arrParams(2))
+                strEntryID = CStr(arrParams(2))
                 SelectedKey = CStr(arrParams(5))
 
 58:             On Error GoTo err_Main
@@ -90,10 +90,10 @@ Public Module mMain
                 ' position. ReplyWithKB wins over Templates, and both run before the team session
                 ' is read.
                 If InStr(strParams, "ReplyWithKB") > 0 Then
-111:                If RootFolderStoreID <> "" And sSender <> "" Then
+111:                If RootFolderStoreID <> "" And strEntryID <> "" Then
 112:                    EndProgressDialog()
 
-113:                    ReplyEmailWithKB(RootFolderStoreID, sSender)
+113:                    ReplyEmailWithKB(RootFolderStoreID, strEntryID)
 114:                End If
                     ' The steps at L0 close the progress dialog that the reply may leave open. The
                     ' Templates return below does not run them.
@@ -134,15 +134,15 @@ Public Module mMain
 155:                            strProblemType = CStr(arrParams(4))
 
 156:                            If objSelectedConfigureList.ListSiteURL <> "" Then
-157:                                CreateKBToSharePoint(RootFolderStoreID, sSender, strProblemCategory, strProblemType)
+157:                                CreateKBToSharePoint(RootFolderStoreID, strEntryID, strProblemCategory, strProblemType)
 158:                            Else
 159:                                MsgBox("Please specify a SharePoint list to be used for storing the KB articles under 'Team Settings menu > Configure KB SharePoint List' and try again!", MsgBoxStyle.Critical, "Team KnowledgeBase Helper")
 160:                            End If
                             ElseIf iID = 200 Then
 98:                             If objSelectedConfigureList.ListSiteURL <> "" And objSelectedConfigureList.ListName <> "" Then
-99:                                 strCode = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/NewForm.aspx"
+99:                                 strNewFormURL = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/NewForm.aspx"
 100:                                On Error Resume Next
-101:                                Process.Start(strCode)
+101:                                Process.Start(strNewFormURL)
 102:                                Err.Clear()
 103:                            Else
 104:                                MsgBox("Please specify a SharePoint list to be used for storing the KB articles under 'Team Settings menu > Configure KB SharePoint List' and try again!", MsgBoxStyle.Critical, "Team KnowledgeBase Helper")
