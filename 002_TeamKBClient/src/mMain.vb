@@ -294,20 +294,20 @@ L1:
                         ' UI choices 0, 1, 3 and 4 become codes 0, 9, 17 and 18. Both
                         ' ReplyKBToEmail and SaveOutlookItemToWordDocuments receive the remapped
                         ' code. Choices 2 and 5 are handled in the branches below.
-                        Case 0 'Outlook Note
-58:                         intSelectedFormatEmbed = 0
+                        Case 0 'Word DOC
+58:                         intSelectedFormatEmbed = typExportToFile.wdFormatDocument
 59:
-                        Case 1 'Rich Text
-60:                         intSelectedFormatEmbed = 9
+                        Case 1 'Single File MHT
+60:                         intSelectedFormatEmbed = typExportToFile.wdFormatMHT
 61:
-                        Case 2 'Email attachment wizard
-62:                         intSelectedFormatEmbed = 10
+                        Case 2 'Inline HTML
+62:                         intSelectedFormatEmbed = typExportToFile.wdFormatFilteredHTML
 63:
-                        Case 3 'MHT
-64:                         intSelectedFormatEmbed = 17
+                        Case 3 'Adobe PDF
+64:                         intSelectedFormatEmbed = typExportToFile.wdFormatPDF
 65:
-                        Case 4 'HTML.
-66:                         intSelectedFormatEmbed = 18
+                        Case 4 'Microsoft XPS
+66:                         intSelectedFormatEmbed = typExportToFile.wdFormatXPS
 67:
 68:                 End Select
 69:                 strFilePath = objSelectedKB.ReplyKBToEmail(objReplyEmail, strSelectedKB, intSelectedFormatEmbed, objEmail)
