@@ -81,7 +81,7 @@ Public Class frmTemplates
     Sub PopulateList(ByVal strKeywords As String, ByVal strKeywordsDescription As String)
         On Error GoTo GlobalErrorHandler
         Dim intKeyword As Integer
-        Dim strDescription As Object
+        Dim arrDescriptions As Object
         Dim arrKeywords As Object
         Dim intTotalKeywords As Integer
         Dim intDescriptionKeywords As Integer
@@ -100,8 +100,8 @@ Public Class frmTemplates
             ' and MaxRows is 10. A single tag with no semicolon gives UBound 0 and takes the Else
             ' branch.
             If intTotalKeywords > 0 Then
-                strDescription = Split(strKeywordsDescription, vbNewLine)
-                intDescriptionKeywords = UBound(strDescription)
+                arrDescriptions = Split(strKeywordsDescription, vbNewLine)
+                intDescriptionKeywords = UBound(arrDescriptions)
                 .Col = 1
                 For intKeyword = LBound(arrKeywords) To UBound(arrKeywords)
                     .SetText(1, intKeyword + 1, CStr(arrKeywords(intKeyword)))
@@ -109,7 +109,7 @@ Public Class frmTemplates
                     ' The description at the same index becomes the cell note. If there are fewer
                     ' description lines than tags, this raises an out-of-range error and the
                     ' handler runs.
-                    .CellNote = CStr(strDescription(intKeyword))
+                    .CellNote = CStr(arrDescriptions(intKeyword))
                 Next
             Else
                 .Col = 1
