@@ -113,9 +113,9 @@ Public Class frmTemplates
                 Next
             Else
                 .Col = 1
-                .SetText(1, 1, CStr(strKeywords))
+                .SetText(1, 1, strKeywords)
                 .Row = 1
-                .CellNote = CStr(strKeywordsDescription)
+                .CellNote = strKeywordsDescription
             End If
 
         End With
@@ -193,7 +193,7 @@ GlobalErrorHandler:
             If .IsFetchCellNote Then
                 If .CellNote <> "" Then
                     e.tipText = .CellNote
-                    e.multiLine = CType(TextTipFetchMultilineConstants.TextTipMultiLine, FPUSpreadADO.TextTipFetchMultilineConstants)
+                    e.multiLine = TextTipFetchMultilineConstants.TextTipMultiLine
                     e.tipWidth = 2500
                     e.showTip = True
                 End If
