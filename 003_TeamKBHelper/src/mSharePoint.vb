@@ -35,13 +35,11 @@ Module mSharePoint
     End Function
 
     Public Function NewSharePointField(ByVal FieldName As String, ByVal DataType As String) As String
-        Dim strNewField As String
         Dim strBody As String
         strBody = "<Field Type=*" & DataType & "* DisplayName=*" & FieldName & "*/>"
         ' Templates write * in place of a quote. Any * in FieldName or DataType also becomes a
         ' quote.
-        strNewField = Replace(strBody, "*", Chr(34))
-        NewSharePointField = strNewField
+        NewSharePointField = Replace(strBody, "*", Chr(34))
     End Function
 
     Public Function GetSharePointFieldName(ByVal strOutlookFieldName As String) As String
@@ -121,7 +119,6 @@ GetListViewURLRelative_Error:
         ' ProblemStatus
         ' ProblemType
         'VarList is actually an array
-        Dim strTemp As String
         Dim blnFillInChoice As Boolean = False
         'this determines whether the choices need to be case sensitive or not
         On Error GoTo ChoicesFields_Error
@@ -157,8 +154,7 @@ GetListViewURLRelative_Error:
 
         ' The swap runs on the whole string after encoding, so a * in a name or choice value also
         ' ends up as a quote.
-        strTemp = Replace(strBody, "*", Chr(34))
-        ChoicesValuesSP = strTemp
+        ChoicesValuesSP = Replace(strBody, "*", Chr(34))
 
         Exit Function
 ChoicesFields_Error:
@@ -167,7 +163,6 @@ ChoicesFields_Error:
 
     Public Function NoteFieldRTF(ByVal strName As String, ByVal strDisplayName As String, Optional ByVal blnPlainNote As Boolean = False) As String
         'Note fields can be HTML, enhanced richtext, plain text etc
-        Dim strTemp As String
         On Error GoTo NoteFieldRTF_Error
         Dim strBody As String = "<Method ID=*1*>"
         If blnPlainNote = False Then
@@ -176,8 +171,7 @@ ChoicesFields_Error:
             strBody = strBody & "<Field Type=*Note* Name=*" & strName & "* DisplayName=*" & strDisplayName & "* RichText=*FALSE* NumLines=*10* Required=*FALSE* />"
         End If
         strBody = strBody & "</Method>"
-        strTemp = Replace(strBody, "*", Chr(34))
-        NoteFieldRTF = strTemp
+        NoteFieldRTF = Replace(strBody, "*", Chr(34))
 
         Exit Function
 
@@ -186,7 +180,6 @@ NoteFieldRTF_Error:
     End Function
 
     Public Function LookUpFieldMultipleValues(ByVal strName As String, ByVal strDisplayName As String) As String
-        Dim strTemp As String
         On Error GoTo LookUpFieldMultipleValues_Error
         Dim strBody As String = "<Method ID=*1*>"
         Dim strListFieldValue As String
@@ -196,8 +189,7 @@ NoteFieldRTF_Error:
         strBody = strBody & "<Field Type=*LookupMulti* Name=*" & strName & "* DisplayName=*" & strDisplayName & "* Required=*FALSE* Mult=*TRUE* List=*Self* ShowField=*" & strListFieldValue & "* StaticName=*" & strName & "* />"
         strBody = strBody & "</Method>"
 
-        strTemp = Replace(strBody, "*", Chr(34))
-        LookUpFieldMultipleValues = strTemp
+        LookUpFieldMultipleValues = Replace(strBody, "*", Chr(34))
         Exit Function
 LookUpFieldMultipleValues_Error:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "SharePoint.LookUpFieldMultipleValues")
@@ -211,7 +203,6 @@ LookUpFieldMultipleValues_Error:
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function NewFieldSP(ByVal FieldName As String, ByVal DataType As String, Optional ByVal ID As Integer = 1, Optional ByVal blnSameNameAndDisplayName As Boolean = False, Optional ByVal blnPlainNote As Boolean = False) As String
-        Dim strTemp As String
         Dim strMatchNameDisplayParam As String = ""
 
         ' A Name attribute is added only on request. LookupMulti fields always get one.
@@ -245,8 +236,7 @@ LookUpFieldMultipleValues_Error:
 
         strBody = strBody & "</Method>"
 
-        strTemp = Replace(strBody, "*", Chr(34))
-        NewFieldSP = strTemp
+        NewFieldSP = Replace(strBody, "*", Chr(34))
         Exit Function
 NewField_Error:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "SharePoint.NewField")
@@ -855,10 +845,7 @@ CopyAttachmentsToCase_Error:
 
     Public Function TransformToValidFileName(ByVal strRawName As String) As String
         On Error GoTo TransformToValidFileName_Error
-        Dim strTransformedName As String
-        strTransformedName = GetValidWindowsFileName(strRawName)
-
-        Return strTransformedName
+        Return GetValidWindowsFileName(strRawName)
 TransformToValidFileName_Error:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "SharePoint.TransformToValidFileName")
     End Function
@@ -902,8 +889,7 @@ ContainsEmbeddedImage_Error:
 
     'Gets the XML needed for the Query
     Public Function GetSharePointFieldXML(ByVal strField As String) As String
-        Dim strXML As String = Replace("<FieldRef Name=*" & strField & "*/>", "*", Chr(34))
-        Return strXML
+        Return Replace("<FieldRef Name=*" & strField & "*/>", "*", Chr(34))
     End Function
 
     ''' <summary>
@@ -1172,8 +1158,7 @@ IsMandatoryFieldKB_Error:
                 strUnMapped = "KB Solution"
             End If
         End If
-        Dim strResults As String = strUnMapped
-        Return strResults
+        Return strUnMapped
 
 UnMappedFields_Error:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "SharePoint.UnMappedFieldsKB")
