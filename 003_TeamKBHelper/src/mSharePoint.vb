@@ -480,7 +480,7 @@ DeleteItemFromSharePoint_Error:
 
         Dim XMLNode As Xml.XmlNode
         Dim XMLAttr As Xml.XmlAttribute
-        Dim cField As cNameValuePair
+        Dim objField As cNameValuePair
         Dim strResult As String
         Dim strItemXML As String = ""
         Dim strNewCaseID As String
@@ -516,9 +516,9 @@ tryAgain:
 
             If ActionMode <> "Delete" Then
                 'For New & Update
-                For Each cField In dicFieldsToUpdate.Values
-                    strItemXML = strItemXML & fncAddField(cField.FieldName, cField.FieldValue)
-                Next cField
+                For Each objField In dicFieldsToUpdate.Values
+                    strItemXML = strItemXML & fncAddField(objField.FieldName, objField.FieldValue)
+                Next objField
             End If
             strItemXML = strItemXML & "</Method>"
             XMLNode = objSharePoint.UpdateListItems(strItemXML)
