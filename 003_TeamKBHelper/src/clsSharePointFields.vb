@@ -145,7 +145,7 @@ L0:
     ''' Matches on the internal Name, not the caption. Returns True only when FieldType is "Note" in
     ''' any letter case. Returns False when no field matches.
     ''' </summary>
-    Public Function GetDataType(strFieldCaption) As Boolean
+    Public Function GetDataType(strFieldName) As Boolean
         Dim objSPField As cSharePointField
         Dim strSPFildName As String = ""
         On Error GoTo L0
@@ -153,7 +153,7 @@ L0:
             For Each objSPField In dicList.Values
                 On Error GoTo L0
                 If Not (objSPField Is Nothing) Then
-                    If objSPField.Name = strFieldCaption Then
+                    If objSPField.Name = strFieldName Then
                         If UCase(objSPField.FieldType) = "NOTE" Then
                             GetDataType = True
                         Else
