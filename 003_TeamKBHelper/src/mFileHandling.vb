@@ -28,18 +28,18 @@ Public Module mFileHandling
         On Error Resume Next
 2:
 3:
-        Dim strCount
-        For strCount = Len(strLocation) To 1 Step -1
+        Dim intPos
+        For intPos = Len(strLocation) To 1 Step -1
 4:
-            If Mid(strLocation, strCount, 1) = "\" Or Mid(strLocation, strCount, 1) = "/" Then
+            If Mid(strLocation, intPos, 1) = "\" Or Mid(strLocation, intPos, 1) = "/" Then
 5:
-                fncGetFileName = Mid(strLocation, strCount + 1)
+                fncGetFileName = Mid(strLocation, intPos + 1)
 6:
                 Exit For
 7:
             End If
 8:
-        Next strCount
+        Next intPos
 9:
         Err.Clear()
     End Function
@@ -67,12 +67,12 @@ Public Module mFileHandling
 3:
         On Error Resume Next
 4:
-        Dim ArrCount As Long
-        ArrCount = InStrRev(strFileName, ".")
+        Dim lngDotPos As Long
+        lngDotPos = InStrRev(strFileName, ".")
 5:
-        GetExtensionNameWithoutDotFromFileName = Right(strFileName, Len(strFileName) - ArrCount)
+        GetExtensionNameWithoutDotFromFileName = Right(strFileName, Len(strFileName) - lngDotPos)
 6:
-        If Not (GetExtensionNameWithoutDotFromFileName = "") And Not (ArrCount = 0) Then
+        If Not (GetExtensionNameWithoutDotFromFileName = "") And Not (lngDotPos = 0) Then
             GetExtensionNameWithoutDotFromFileName = GetExtensionNameWithoutDotFromFileName
         End If
 7:
@@ -120,7 +120,6 @@ subError:
         If Len(strText) = 0 Then Exit Function
         If Len(strFind) = 0 Then Exit Function
 
-        Dim strTemp As Long
         Dim lngCount As Long
         Dim lngPos As Long
 
@@ -128,7 +127,6 @@ subError:
 
         Do
             lngPos = InStr(lngPos, strText, strFind, lngCompare)
-            strTemp = lngPos
             If lngPos > 0 Then
                 lngCount = lngCount + 1
                 ' Skipping past the whole match counts only non-overlapping hits, so "aaaa"
