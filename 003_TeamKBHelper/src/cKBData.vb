@@ -80,7 +80,7 @@ L0:
             strPathName = ""
 
             ' Attachments with no value here are skipped, so their links stay as "cid:".
-            strImageName = Trim(objAttachment.Fields(923926558))
+            strImageName = Trim(objAttachment.Fields(&H3712001E))
             If strImageName = "" Then
                 'image id not found
             Else
@@ -121,15 +121,11 @@ L0:
     ''' Returns "" when the SharePoint connection cannot be made.
     ''' </summary>
     Public Function GetSharePointUserName(ByVal strTechEmail As String) As String
-        Dim strSharePointTechName As String
         On Error GoTo L0
         If Not ConnectToSharePointListCommonCode() Then Return ""
 
 
-        strSharePointTechName = objSharePoint.ConnectUser(strTechEmail, False, False)
-
-
-        GetSharePointUserName = strSharePointTechName
+        GetSharePointUserName = objSharePoint.ConnectUser(strTechEmail, False, False)
 
         Exit Function
 L0:
@@ -143,13 +139,13 @@ L0:
     Public Function GetKBFromOutlookItem(ByRef ouiMail As Object, ByVal strProblemCategory As String, ByVal strProblemType As String) As Boolean
         On Error GoTo L0
 
-        Dim obj As Object
+        Dim objSafeItem As Object
         Dim strError As String
 
         If funcStartRedemption() Then
-            obj = fncCreateObject("AMTLib.AMTMailItem")
+            objSafeItem = fncCreateObject("AMTLib.AMTMailItem")
 
-            If obj Is Nothing Then
+            If objSafeItem Is Nothing Then
                 MsgBox("A library file is missing!" & vbCrLf & "Please re-install the client tool application using the setup.exe" & vbCrLf & vbCrLf & "Error was: " & Err.Description & " (" & Err.Number & ")", MsgBoxStyle.Critical, "Team KnowledgeBase Helper")
                 Err.Clear()
                 Exit Function
@@ -162,16 +158,16 @@ L0:
 
             On Error GoTo L0
 
-            obj.Item = ouiMail
-            obj.AuthKey = "YOUR_AUTH_KEY"
+            objSafeItem.Item = ouiMail
+            objSafeItem.AuthKey = "YOUR_AUTH_KEY"
 
             ' Only HTML bodies get their image links rewritten; other formats keep the plain body.
             If ouiMail.BodyFormat = OlBodyFormat.olFormatHTML Then
                 ' No ID is passed, so image links point at the "**X**" folder until the item
                 ' exists.
-                HTMLBody = GetCaseBodyOptimizedForSharePoint(obj)
+                HTMLBody = GetCaseBodyOptimizedForSharePoint(objSafeItem)
             Else
-                HTMLBody = obj.body
+                HTMLBody = objSafeItem.body
             End If
 
             ProblemCategory = strProblemCategory
@@ -179,15 +175,15 @@ L0:
 
             On Error GoTo L0
 
-            strError = CopyAttachmentsToTicket(obj, dicAttachments)
+            strError = CopyAttachmentsToTicket(objSafeItem, dicAttachments)
 
-            obj = Nothing
+            objSafeItem = Nothing
 
             GetKBFromOutlookItem = True
 
         End If
 
-        obj = Nothing
+        objSafeItem = Nothing
         Exit Function
 
 L0:
