@@ -181,7 +181,7 @@ EH:
                                               ByVal strDestinationFolderPath As String) As String
         On Error GoTo EH
         Dim outputFileName As String = ""
-        Dim result As PeldeNor.Office365.DownloadFile
+        Dim objDownloader As PeldeNor.Office365.DownloadFile
         Dim strSubSiteName As String
         ' This overrides the EH handler, so EH is not reached; a failing constructor, CInt or
         ' download leaves outputFileName as "".
@@ -194,10 +194,10 @@ EH:
 
         outputFileName = ""
 
-        result = New PeldeNor.Office365.DownloadFile(targetSite, UserName, Password)
+        objDownloader = New PeldeNor.Office365.DownloadFile(targetSite, UserName, Password)
         Err.Clear()
-        If Not result Is Nothing Then
-            outputFileName = result.DownloadAttachedFileFromListItem(targetSite, strSubSiteName, _
+        If Not objDownloader Is Nothing Then
+            outputFileName = objDownloader.DownloadAttachedFileFromListItem(targetSite, strSubSiteName, _
                 CInt(ticketID), AttachmentName, Replace(listName, " ", "%20"), strDestinationFolderPath)
 
         End If
