@@ -15,7 +15,7 @@ Public Class cSharePointConnection
     Public objSOAPLists As ListService.Lists
     Public objSOAPWebs As WebsService.Webs
     Public objSOAPUserGroup As UsersService.UserGroup
-    Public objFformAuthentication As FormAuthenticationService.Authentication
+    Public objFormAuthentication As FormAuthenticationService.Authentication
 
     Public ServerPath As String
     Public ListName As String
@@ -48,7 +48,7 @@ Public Class cSharePointConnection
 
         SetValidServerURL()
 
-        objFformAuthentication = New FormAuthenticationService.Authentication
+        objFormAuthentication = New FormAuthenticationService.Authentication
         Dim blnFormAuthenticationEnabled As Boolean
         Dim strFormAuthenticationWSDL As String = ""
         Dim objCredential As CookieContainer
@@ -57,8 +57,8 @@ Public Class cSharePointConnection
 
         ' No ?WSDL suffix is added here; the endpoint itself is called.
         strFormAuthenticationWSDL = ServerPath & "_vti_bin/authentication.asmx"
-        objFformAuthentication.Url = strFormAuthenticationWSDL
-        objCredential = GetFormBasedCredential(strFormAuthenticationWSDL, objFformAuthentication, UserName, Password)
+        objFormAuthentication.Url = strFormAuthenticationWSDL
+        objCredential = GetFormBasedCredential(strFormAuthenticationWSDL, objFormAuthentication, UserName, Password)
 
         Return objCredential
         Exit Function
@@ -68,20 +68,20 @@ Err_Handler:
     End Function
 
     'Function to get CookieContainer for form based Sharepoint site using ASMX Web Service 
-    Public Function GetFormBasedCredential(ByVal targetSite As String, ByVal objFformAuthentication As FormAuthenticationService.Authentication, ByVal strUserName As String, ByVal strPassword As String) As CookieContainer
+    Public Function GetFormBasedCredential(ByVal targetSite As String, ByVal objFormAuthentication As FormAuthenticationService.Authentication, ByVal strUserName As String, ByVal strPassword As String) As CookieContainer
         On Error GoTo Err_Handler
         ' Each login gets a fresh container, so cookies from an earlier session are never carried
         ' over.
-        objFformAuthentication.CookieContainer = New CookieContainer()
-        objFformAuthentication.AllowAutoRedirect = True
+        objFormAuthentication.CookieContainer = New CookieContainer()
+        objFormAuthentication.AllowAutoRedirect = True
         ' From here a throwing Login call leaves objLoginResult as Nothing, and the function
         ' returns Nothing instead of reaching the handler.
         On Error Resume Next
-        Dim objLoginResult As FormAuthenticationService.LoginResult = objFformAuthentication.Login(strUserName, strPassword)
+        Dim objLoginResult As FormAuthenticationService.LoginResult = objFormAuthentication.Login(strUserName, strPassword)
         If Not objLoginResult Is Nothing Then
             ' Only NoError hands back the cookies; every other code returns Nothing.
             If objLoginResult.ErrorCode = FormAuthenticationService.LoginErrorCode.NoError Then
-                GetFormBasedCredential = objFformAuthentication.CookieContainer
+                GetFormBasedCredential = objFormAuthentication.CookieContainer
             Else
                 GetFormBasedCredential = Nothing
             End If
@@ -1304,15 +1304,13 @@ Err_Handler:
             xmlBatch.SetAttribute("OnError", "Return")
             xmlBatch.InnerXml = strBatchXML
 
-            Dim xmlResponse As XmlNode
             Dim strListSelection As String
             If ListGUID <> "" Then
                 strListSelection = ListGUID
             Else
                 strListSelection = ListName
             End If
-            xmlResponse = objSOAPLists.UpdateListItems(strListSelection, xmlBatch)
-            UpdateListItems = xmlResponse
+            UpdateListItems = objSOAPLists.UpdateListItems(strListSelection, xmlBatch)
         End If
         xmlBatch = Nothing
         xmlDoc = Nothing
