@@ -211,7 +211,7 @@ Error_Handler:
 		Dim lngPos As Long
 		Dim strCID As String
 		Dim strWindowsTempFolder As String = ""
-		Dim strOrigHTMLBody As String
+		Dim strEntryID As String
 		Dim objNSItem As Object
 		Dim strTemplate As String = ""
 		Dim strHTMLBody2 As String
@@ -252,7 +252,7 @@ Error_Handler:
 							' is attached to it.
 							ouiOutGoingEmail.Save()
 							Err.Clear()
-							strOrigHTMLBody = ouiOutGoingEmail.EntryID
+							strEntryID = ouiOutGoingEmail.EntryID
 							AttachImageWithCIDToOutlookItem(ouiOutGoingEmail, strPath, strCID)
 							strHtmlBody = Trim(AppendHTMLBodyWithCIDImage(strHtmlBody, strCID, "cid:" & strCID))
 							' If the helper returns an empty string, the body falls back to the
@@ -313,16 +313,16 @@ Error_Handler:
 			' Remove the email from the draft folder
 			On Error Resume Next
 
-			Dim objOutlookFolder As Object
+			Dim objMovedItem As Object
 			' Move returns the moved item, and the original reference is dropped. Only the item
 			' returned by the second move, now in Drafts, goes back to the caller. If the first
 			' move fails, nothing is returned.
-			objOutlookFolder = ouiOutGoingEmail.Move(ounCurrNameSpace.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox))
+			objMovedItem = ouiOutGoingEmail.Move(ounCurrNameSpace.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox))
 			Err.Clear()
 			ouiOutGoingEmail = Nothing
-			If objOutlookFolder IsNot Nothing Then
+			If objMovedItem IsNot Nothing Then
 				On Error Resume Next
-				ouiOutGoingEmail = objOutlookFolder.Move(ounCurrNameSpace.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDrafts))
+				ouiOutGoingEmail = objMovedItem.Move(ounCurrNameSpace.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDrafts))
 				ReplyToEmail = ouiOutGoingEmail
 				Err.Clear()
 			End If
@@ -406,9 +406,6 @@ Error_Handler:
 
 		Dim objPostItem As Object
 		Dim objNewItem As Object
-		Dim strNewFileName As String
-
-		strNewFileName = strFileName
 
 		On Error GoTo Error_Handler
 
@@ -426,7 +423,7 @@ Error_Handler:
 		On Error GoTo Error_Handler
 		objPostItem = objNewItem.Attachments.Add(strFilePath)
 		objPostItem.Fields(&H370E001E) = "image/jpeg"
-		objPostItem.Fields(&H3712001E) = strNewFileName
+		objPostItem.Fields(&H3712001E) = strFileName
 
 		objPostItem = Nothing
 		objNewItem = Nothing
