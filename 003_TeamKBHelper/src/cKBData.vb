@@ -85,7 +85,7 @@ L0:
                 'image id not found
             Else
                 If strID = "" Then
-                    strPathName = "/Lists/" & objSelectedConfigureList.ListName & "/Attachments/" & "**X**" & "/" & objAttachment.filename
+                    strPathName = "/Lists/" & objSelectedConfigureList.ListName & "/Attachments/" & CASE_ID_CID & "/" & objAttachment.filename
                 Else
                     strPathName = "/Lists/" & objSelectedConfigureList.ListName & "/Attachments/" & strID & "/" & objAttachment.filename
                 End If
@@ -227,7 +227,7 @@ L0:
                             ' The real ID replaces "**X**" and the body is sent again, so image
                             ' links point at the new item's attachment folder. strReturn keeps the
                             ' ID from the create call.
-                            BodyNamePairValue.FieldValue = Replace(BodyNamePairValue.FieldValue, "**X**", strNewID)
+                            BodyNamePairValue.FieldValue = Replace(BodyNamePairValue.FieldValue, CASE_ID_CID, strNewID)
                             strNewID = UpdateCaseBodyInSharePoint(strNewID, BodyNamePairValue, Nothing, Nothing, Nothing, Nothing, Nothing)
                         End If
                     End If
