@@ -225,7 +225,7 @@ L0:
             ' "[NEW LIST FIELD]" always comes first and a blank entry always comes last, even with
             ' no match. An empty match gives "[NEW LIST FIELD]" & vbTab & vbTab & " ". An empty
             ' dictionary returns "" instead.
-            strRet = "[NEW LIST FIELD]" & vbTab & strRet & vbTab & " "
+            strRet = CONST_NEW_FIELD & vbTab & strRet & vbTab & " "
         End If
         ToDropDownList = strRet
         objSPField = Nothing
