@@ -1054,17 +1054,17 @@ ConnectToSharePointListCommonCode_Error:
                                              , ByVal VarList As Object) As Boolean
         'strChoiceSPField - the SharePoint value. Need to check for display name
         On Error GoTo populateFieldsToChoiceFieldSP_Error
-        Dim retVisible As Boolean
+        Dim blnPopulated As Boolean
         ' False is returned when the connection cannot be made.
         If ConnectToSharePointListCommonCode(tCaseListSiteURL, tCaseListName, tCaseListGUID) = False Then
             Exit Function
         End If
         On Error GoTo populateFieldsToChoiceFieldSP_Error
         If objSharePoint Is Nothing = False Then
-            retVisible = objSharePoint.PopulateListValuesToChoiceField(strChoiceSPField, strChoiceDisplayName, VarList)
+            blnPopulated = objSharePoint.PopulateListValuesToChoiceField(strChoiceSPField, strChoiceDisplayName, VarList)
         End If
 
-        Return retVisible
+        Return blnPopulated
 
 populateFieldsToChoiceFieldSP_Error:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "SharePoint.populateFieldsToChoiceFieldSP")
@@ -1075,7 +1075,7 @@ populateFieldsToChoiceFieldSP_Error:
                                                   , ByVal VarList As Object) As Boolean
         'strChoiceSPField - the SharePoint value. Need to check for display name
         On Error GoTo populateFieldsToChoiceFieldSP_Error
-        Dim retVisible As Boolean = True
+        Dim blnPopulated As Boolean = True
         If objSharePoint Is Nothing = False Then
             On Error GoTo populateFieldsToChoiceFieldSP_Error
             If objSharePoint Is Nothing = False Then
