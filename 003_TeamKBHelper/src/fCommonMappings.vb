@@ -584,7 +584,7 @@ ErrHandler:
 
         ' Choosing this combo entry creates a new SharePoint column instead of mapping to an
         ' existing one.
-        If CStr(varDisplayName) = "[NEW LIST FIELD]" Then
+        If CStr(varDisplayName) = CONST_NEW_FIELD Then
             ' TopMost is turned off while the input box is open so it is not hidden behind this
             ' form, and it is turned back on afterwards.
             Me.TopMost = False

@@ -71,11 +71,11 @@ Public Class frmSelectKB
                             ' nested Or elements: ((HTMLBody or Subject) or Category) or Type.
                             ' Each later condition closes one Or before it is added.
                             strFilterXML = "<Where><Or><Or><Or>"
-                            strFilterXML += getQueryXMLLogicalOperator(GetSharePointFieldName("HTMLBody"), txtKeyword.Text, "Text", "Contains")
-                            strFilterXML += getQueryXMLLogicalOperator(GetSharePointFieldName("Subject"), txtKeyword.Text, "Text", "Contains")
+                            strFilterXML += getQueryXMLLogicalOperator(GetSharePointFieldName("HTMLBody"), txtKeyword.Text, "Text", CONST_CONTAINS)
+                            strFilterXML += getQueryXMLLogicalOperator(GetSharePointFieldName("Subject"), txtKeyword.Text, "Text", CONST_CONTAINS)
 
-                            strFilterXML += "</Or>" & getQueryXMLLogicalOperator(GetSharePointFieldName("ProblemCategory"), txtKeyword.Text, "Text", "Contains")
-                            strFilterXML += "</Or>" & getQueryXMLLogicalOperator(GetSharePointFieldName("ProblemType"), txtKeyword.Text, "Text", "Contains")
+                            strFilterXML += "</Or>" & getQueryXMLLogicalOperator(GetSharePointFieldName("ProblemCategory"), txtKeyword.Text, "Text", CONST_CONTAINS)
+                            strFilterXML += "</Or>" & getQueryXMLLogicalOperator(GetSharePointFieldName("ProblemType"), txtKeyword.Text, "Text", CONST_CONTAINS)
                             strFilterXML += "</Or></Where>"
                         End If
                     End If
